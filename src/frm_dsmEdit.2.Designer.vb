@@ -1,0 +1,51 @@
+Partial Class frm_dsmEdit
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents dlgFileOpen As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents dlgFolderOpen As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents cntSplitMain As System.Windows.Forms.SplitContainer
+    Friend WithEvents mnuMain As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnu_file As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnu_file_Open As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnu_file_NewForPackage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnu_file_Save As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnu_file_Separator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnu_file_Exit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnu_file_New As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tTip As System.Windows.Forms.ToolTip
+    Friend WithEvents ImgList As System.Windows.Forms.ImageList
+    Friend WithEvents dlgFileSave As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents cnt_FileEntry As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cnt_Dependent As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cnt_Dependent_Add As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Dependent_CopyFromFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Dependent_Del As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Dependent_DelAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Dependent_Separator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cnt_Dependent_Identify As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Dependent_UpdateVersions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Shadow As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cnt_Shadow_Add As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Shadow_CopyFromFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Shadow_Del As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Shadow_DelAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Certs As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cnt_Certs_Add As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Certs_AddFromFolder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Certs_CopyFromFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Certs_Del As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_Certs_Separator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cnt_Certs_Export As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_AddFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_AddModule As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_Del As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_Separator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cnt_FileEntry_Flags As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_Flags_S As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_Flags_H As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_Flags_D As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_Flags_N As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_Flags_P As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_Flags_K As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cnt_FileEntry_Flags_X As System.Windows.Forms.ToolStripMenuItem
+End Class
