@@ -1,12 +1,6 @@
 Imports System.io
 Imports System.Text
 
-Enum PEmoduleExceptionCodesEnum
-    FileNotFound
-    HeaderIsInvalid
-    HeaderSectionsDataIsInvalid
-End Enum
-
 
 Class PEmoduleImage:Implements System.IComparable(Of PEmoduleImage)
     Private _name As String
@@ -20,7 +14,7 @@ Class PEmoduleImage:Implements System.IComparable(Of PEmoduleImage)
     Private _sections As New ArrayList
 
     Private _relocSectNumber As integer
-    Private _relocTable As New SortedList(Of uint,RelocEntry)
+    Private _relocTable As New SortedList(Of UInteger,RelocEntry)
 
     Property Name As String
         Get

@@ -3,9 +3,6 @@ Imports System.IO
 Partial Public Class frm_osBuilder
     Inherits Form
 
-    Private DpiString As String
-    Private ReshString As String
-    Private ResvString As String
 
 #Region "Открытие корневой папки"
     ''' <summary>
