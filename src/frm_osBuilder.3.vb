@@ -455,7 +455,7 @@ OpenDirSkip:
                 If tplPath = "" Then
                     txtLog.AppendText("Шаблон не найден" & vbCrLf & vbCrLf)
 
-                    If Settings.OsBuilder.UseXipType = XipProcessingType.UseCab Then
+                    If Settings.OsBuilder.UseXipType = OsBuilderEnum.XipType.Uncompressed Then
                         Dim path1 As String = Path.Combine(romPath, "xip.bin")
                         'Instead of creating new, parse current ROM xip.bin to XipClass
                         'create text information about XIP

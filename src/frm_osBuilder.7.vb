@@ -206,14 +206,14 @@ Partial Public Class frm_osBuilder
                     Directory.CreateDirectory(tplTempPath)
                     ' The XIP is taken from the template only when the settings do not select
                     ' ROM\xip.bin.
-                    If Settings.OsBuilder.UseXipType <> XipTypeEnum.UseXipBin Then .ExtractXip(Path.Combine(tplTempPath, "out.bin"))
+                    If Settings.OsBuilder.UseXipType <> OsBuilderEnum.XipType.Uncompressed Then .ExtractXip(Path.Combine(tplTempPath, "out.bin"))
                 End With
             End If
 
             ' log - XIP.bin From rom file or tpl\out.bin
             Dim txt As String = vbNewLine & "XIP "
             Dim pathXip As String
-            If Settings.OsBuilder.UseXipType = XipTypeEnum.UseXipBin Then
+            If Settings.OsBuilder.UseXipType = OsBuilderEnum.XipType.Uncompressed Then
                 pathXip = Path.Combine(romPath, "xip.bin")
                 txt &= "(ROM\xip.bin)"
             Else

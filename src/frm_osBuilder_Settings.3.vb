@@ -7,7 +7,7 @@ Partial Public Class frm_osBuilder_Settings
     ''' Copies the saved settings into the controls. Some paths are normalised here and written back
     ''' to Settings, so loading the form alone can change the stored values.
     ''' </summary>
-    Private Sub frm_osBuilder_Settings_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frm_osBuilder_Settings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With Settings
             'изменения в древе-------------------------------------------------
 

@@ -53,10 +53,9 @@ Partial Class frm_osBuilder_Settings
     ''' </summary>
     Private FAT32FilePath As String
     ''' <summary>
-    ''' lModulesList and uModulesList have no initializer, so they are Nothing until assigned.
     ''' ArrayList items come back as Object and need a cast before use.
     ''' </summary>
-    Private lModulesList As ArrayList
-    Private uModulesList As ArrayList
+    Private lModulesList As New ArrayList
+    Private uModulesList As New ArrayList
 
 End Class
