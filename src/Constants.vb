@@ -252,3 +252,15 @@ Public Structure DeviceManifestHeader
     Dim InterfaceGuid As Guid
 End Structure
 #End Region
+
+#Region " RomPartTypes "
+''' <summary>
+''' Partition types of the ROM partition table.
+''' </summary>
+Public Enum RomPartTypes As Byte
+    None = 0
+    KernelLoader = &H20
+    XipCompressed = &H23
+    ImgFs = &H25
+End Enum
+#End Region

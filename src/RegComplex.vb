@@ -41,7 +41,7 @@ Public Class RegComplex
         ' adds HKEY_LOCAL_MACHINE, then HKEY_LOCAL_MACHINE\A, then the key itself. If the full key
         ' already exists, rKey is not stored and later parameters go to the stored key.
         For i = 0 To rKey.LastNodeLevel
-            temp &= rKey.Node(i)
+            temp &= rKey.NodeName(i)
             If Not Me.KeyExists(temp) Then 'if key is not existing, then add it into collection
                 If i < rKey.LastNodeLevel Then
                     Dim newKey As New RegKey(String.Format("[{0}]", temp))
@@ -298,7 +298,7 @@ WrongLine:
                 Case RegExportOptions.ExportForDefaultHV
                     For i = 0 To Me.KeysCount - 1
                         'if node is HKCU then ignore
-                        If Me(i).Node(0).ToUpper = "HKEY_CURRENT_USER" Then
+                        If Me(i).NodeName(0).ToUpper = "HKEY_CURRENT_USER" Then
                             'skip this key
                             Continue For
                         End If
@@ -312,7 +312,7 @@ WrongLine:
                 Case RegExportOptions.ExportForUserHV
                     For i = 0 To Me.KeysCount - 1
                         'if node is not HKCU then ignore
-                        If Me(i).Node(0).ToUpper <> "HKEY_CURRENT_USER" Then
+                        If Me(i).NodeName(0).ToUpper <> "HKEY_CURRENT_USER" Then
                             'skip this key
                             Continue For
                         End If

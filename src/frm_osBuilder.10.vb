@@ -942,9 +942,9 @@ RomMissed:
             ' Two ROM regions. Region 0 is empty, with Lo = Hi = Slot0. Region 1 runs from
             ' dllFirstHi to the XIP header's dllLast.
             infoRom.RomCount = 2
-            infoRom.RomLo(0) = infoVm.Slot0
+            infoRom.RomLow(0) = infoVm.Slot0
             infoRom.RomHi(0) = infoVm.Slot0
-            infoRom.RomLo(1) = CurrentXip.dllFirstHi
+            infoRom.RomLow(1) = CurrentXip.dllFirstHi
             infoRom.RomHi(1) = CurrentXip.HDR.dllLast
 
             CurrentXip = Nothing

@@ -33,7 +33,7 @@ Partial Public Class frm_osBuilder
                             rF.Import(fRgu)
                             Dim kI As Integer = rF.IndexOfKey("HKEY_LOCAL_MACHINE\SOFTWARE\OEM\MASD")
                             If kI <> -1 Then
-                                rK = rF.Item(kI)
+                                rK = rF.RegistryKey(kI)
                                 If rK.ParametersCount > 0 Then
                                     ' Only the first value under the key is shown, with its quotes
                                     ' stripped.

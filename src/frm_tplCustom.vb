@@ -95,7 +95,7 @@ Public Class frm_tplCustom
                     grdPTable.Item(8, r - 1).Value = .partEnCylUnpacked(r)
                     grdPTable.Item(9, r - 1).Value = .partEnHead(r)
                     grdPTable.Item(10, r - 1).Value = .partEnSectUnpacked(r)
-                    grdPTable.Item(11, r - 1).Value = .PTable(r)
+                    grdPTable.Item(11, r - 1).Value = .partEntryText(r)
                 Next
 
                 grdFlashReg.Rows.Clear()

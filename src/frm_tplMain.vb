@@ -155,7 +155,7 @@ Public Class frm_tplMain
                     grdPTable(8, i - 1).Value = .partEnCylUnpacked(i)
                     grdPTable(9, i - 1).Value = .partEnHead(i)
                     grdPTable(10, i - 1).Value = .partEnSectUnpacked(i)
-                    grdPTable(11, i - 1).Value = .PartTable(i)
+                    grdPTable(11, i - 1).Value = .partEntryText(i)
                 End If
             Next
 
