@@ -734,6 +734,136 @@ Partial Public Class DeviceManifest
         Return DSM
     End Function
 
+    Public Shared Function Read(ByVal reader As BinaryReader, ByVal offset As Long, ByVal length As Long, ByVal fileName As String) As DeviceManifest
+        Dim DSM As New DeviceManifest
+        Dim hdr As New DeviceManifestHeader
+        Dim fName As String = Path.GetFileName(fileName)
+        Dim hdrSize As Integer = Marshal.SizeOf(hdr)
+        Dim mfeSize As Integer = Marshal.SizeOf(New ManifestFileFileEntry)
+        Dim depSize As Integer = Marshal.SizeOf(New DependentEntry)
+        Dim i As Integer
+
+        ' Все смещения в DSM отсчитываются от его начала (offset), раздел должен лежать в пределах length после заголовка
+        Dim outOfData = Function(sOffset As UInteger, sSize As Long) sOffset < hdr.dwStructSize OrElse sOffset + sSize > length
+
+        If length < hdrSize Then Throw New PkgException("Размер файла " & fName & " меньше заголовка DSM", PkgExceptionCodesEnum.FileLengthIsLow)
+        Try
+            'A. Заголовок
+            reader.BaseStream.Seek(offset, SeekOrigin.Begin)
+            hdr.dwStructSize = reader.ReadUInt32()
+            hdr.dwPackageFlags = reader.ReadUInt32()
+            hdr.dwProcessorID = reader.ReadUInt32()
+            hdr.dwOSVersion = reader.ReadUInt32()
+            hdr.dwPlatformID = reader.ReadUInt32()
+            hdr.dwNameLength = reader.ReadUInt32()
+            hdr.dwNameOffset = reader.ReadUInt32()
+            hdr.dwDependentCount = reader.ReadUInt32()
+            hdr.dwDependentOffset = reader.ReadUInt32()
+            hdr.dwShadowCount = reader.ReadUInt32()
+            hdr.dwShadowOffset = reader.ReadUInt32()
+            hdr.dwFileCount = reader.ReadUInt32()
+            hdr.dwFileListOffset = reader.ReadUInt32()
+            hdr.cbCERTData = reader.ReadUInt32()
+            hdr.dwCERTDataOffset = reader.ReadUInt32()
+            hdr.PackageVersion.Major = reader.ReadUInt16()
+            hdr.PackageVersion.Minor = reader.ReadUInt16()
+            hdr.PackageVersion.QFELevel = reader.ReadUInt16()
+            hdr.PackageVersion.BuildNumber = reader.ReadUInt16()
+            hdr.PrevPkgVersion.Major = reader.ReadUInt16()
+            hdr.PrevPkgVersion.Minor = reader.ReadUInt16()
+            hdr.PrevPkgVersion.QFELevel = reader.ReadUInt16()
+            hdr.PrevPkgVersion.BuildNumber = reader.ReadUInt16()
+            hdr.InterfaceVersion.Major = reader.ReadUInt16()
+            hdr.InterfaceVersion.Minor = reader.ReadUInt16()
+            hdr.InterfaceVersion.QFELevel = reader.ReadUInt16()
+            hdr.InterfaceVersion.BuildNumber = reader.ReadUInt16()
+            hdr.PackageGuid = New Guid(reader.ReadBytes(16))
+            hdr.InterfaceGuid = New Guid(reader.ReadBytes(16))
+
+            'B. Проверка заголовка и разделов
+            If hdr.dwStructSize < hdrSize OrElse hdr.dwStructSize > length Then Throw New PkgException("Неверный заголовок DSM в файле " & fName, PkgExceptionCodesEnum.HeaderIsInvalid)
+            If hdr.dwFileCount > 0 AndAlso outOfData(hdr.dwFileListOffset, CLng(hdr.dwFileCount) * mfeSize) Then Throw New PkgException("Неверное смещение списка файлов в " & fName, PkgExceptionCodesEnum.FileEntryOffsetIsInvalid)
+            If hdr.dwDependentCount > 0 AndAlso outOfData(hdr.dwDependentOffset, CLng(hdr.dwDependentCount) * depSize) Then Throw New PkgException("Неверное смещение списка зависимостей в " & fName, PkgExceptionCodesEnum.DependentOffsetIsInvalid)
+            If hdr.dwShadowCount > 0 AndAlso outOfData(hdr.dwShadowOffset, CLng(hdr.dwShadowCount) * 16) Then Throw New PkgException("Неверное смещение списка Shadow в " & fName, PkgExceptionCodesEnum.ShadowOffsetIsInvalid)
+            If hdr.cbCERTData > 0 AndAlso outOfData(hdr.dwCERTDataOffset, hdr.cbCERTData) Then Throw New PkgException("Неверное смещение данных сертификатов в " & fName, PkgExceptionCodesEnum.CertDataOffsetIsInvalid)
+            If outOfData(hdr.dwNameOffset, CLng(hdr.dwNameLength) * 2) Then Throw New PkgException("Неверные данные имени пакета в " & fName, PkgExceptionCodesEnum.NameDataIsInvalid)
+
+            'C. Записи файлов (имена читаются в шаге H)
+            Dim mfe(CInt(hdr.dwFileCount) - 1) As ManifestFileFileEntry
+            reader.BaseStream.Seek(offset + hdr.dwFileListOffset, SeekOrigin.Begin)
+            For i = 0 To mfe.Length - 1
+                mfe(i).nameLength = reader.ReadUInt32()
+                mfe(i).flags = reader.ReadUInt32()
+                mfe(i).nameOffset = reader.ReadUInt32()
+                mfe(i).exebase = reader.ReadUInt32()
+                mfe(i).fileSize = reader.ReadUInt32()
+                If outOfData(mfe(i).nameOffset, CLng(mfe(i).nameLength) * 2) Then Throw New PkgException("Неверные данные имени файла в " & fName, PkgExceptionCodesEnum.NameDataIsInvalid)
+            Next
+
+            'D. Зависимости
+            reader.BaseStream.Seek(offset + hdr.dwDependentOffset, SeekOrigin.Begin)
+            For i = 1 To CInt(hdr.dwDependentCount)
+                Dim dep As New DependentEntry
+                dep.size = reader.ReadUInt32()
+                dep.version.Major = reader.ReadUInt16()
+                dep.version.Minor = reader.ReadUInt16()
+                dep.version.QFELevel = reader.ReadUInt16()
+                dep.version.BuildNumber = reader.ReadUInt16()
+                dep.guid = New Guid(reader.ReadBytes(16))
+                DSM._dependentEntries.Add(dep)
+            Next
+
+            'E. Shadows
+            reader.BaseStream.Seek(offset + hdr.dwShadowOffset, SeekOrigin.Begin)
+            For i = 1 To CInt(hdr.dwShadowCount)
+                DSM._shadowEntries.Add(New Guid(reader.ReadBytes(16)))
+            Next
+
+            'F. Сертификаты, записанные подряд; нечитаемые данные помечают DSM флагом CertDamaged
+            If hdr.cbCERTData > 0 Then
+                reader.BaseStream.Seek(offset + hdr.dwCERTDataOffset, SeekOrigin.Begin)
+                DSM._certBytes = reader.ReadBytes(CInt(hdr.cbCERTData))
+                Dim pos As Integer = 0
+                Try
+                    While pos < DSM._certBytes.Length
+                        Dim certData(DSM._certBytes.Length - pos - 1) As Byte
+                        Array.Copy(DSM._certBytes, pos, certData, 0, certData.Length)
+                        ' Import(Byte()) не работает в Mono, конструктор читает те же данные
+                        Dim cert As New X509Certificate(certData)
+                        DSM._certCollection.Add(cert)
+                        pos = pos + cert.GetRawCertData.Length
+                    End While
+                Catch ex As Exception
+                    DSM._certDamaged = True
+                End Try
+            End If
+
+            'G. Имя пакета
+            reader.BaseStream.Seek(offset + hdr.dwNameOffset, SeekOrigin.Begin)
+            DSM._name = Encoding.Unicode.GetString(reader.ReadBytes(CInt(hdr.dwNameLength) * 2))
+
+            'H. Имена файлов; порядок записей сохраняется как в файле
+            For i = 0 To mfe.Length - 1
+                reader.BaseStream.Seek(offset + mfe(i).nameOffset, SeekOrigin.Begin)
+                Dim fe As New ManifestFileEntry(Encoding.Unicode.GetString(reader.ReadBytes(CInt(mfe(i).nameLength) * 2)), mfe(i).flags)
+                fe.NameOffset = mfe(i).nameOffset
+                fe.ExeBase = mfe(i).exebase
+                fe.FileSize = mfe(i).fileSize
+                DSM._fileEntries.Add(fe)
+            Next
+        Catch eosEx As EndOfStreamException
+            ' EndOfStreamException - это IOException, которую Read(String) выдал бы как IOError (64)
+            Throw New PkgException("Неожиданный конец файла " & fName, PkgExceptionCodesEnum.FileLengthIsLow)
+        End Try
+
+        DSM._theHeader = hdr
+        DSM._packageVersionInfo = New VersionInfo(hdr.PackageVersion.Major, hdr.PackageVersion.Minor, hdr.PackageVersion.QFELevel, hdr.PackageVersion.BuildNumber)
+        DSM._targetPackageVersionInfo = New VersionInfo(hdr.PrevPkgVersion.Major, hdr.PrevPkgVersion.Minor, hdr.PrevPkgVersion.QFELevel, hdr.PrevPkgVersion.BuildNumber)
+        DSM._interfaceVersionInfo = New VersionInfo(hdr.InterfaceVersion.Major, hdr.InterfaceVersion.Minor, hdr.InterfaceVersion.QFELevel, hdr.InterfaceVersion.BuildNumber)
+        DSM._fileName = fileName
+        Return DSM
+    End Function
+
     Public Sub SyncFileEntryList(ByVal folderPath As String, Optional ByVal ExcludeList As ArrayList = Nothing)
         'исключает из списка файлов, отсутствующие в каталоге, 
         'а потом проверяет соответствие имеющихся.
@@ -1046,6 +1176,7 @@ Partial Public Class DeviceManifest
             offset = CType(offset + _certBytes.Length, UInteger)
         Else
             _theHeader.dwCERTDataOffset = 0
+            _theHeader.cbCERTData = 0
         End If
 
         ' ...then comes the name.

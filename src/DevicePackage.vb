@@ -189,5 +189,25 @@ Public Class DevicePackage
     End Property
 #End Region
 
+    ''' <summary>
+    ''' Reads the package whose folder holds dsmFile. A damaged manifest leaves Manifest as Nothing.
+    ''' </summary>
+    Public Shared Function Read(ByVal dsmFile As String, ByVal rootPath As String, ByVal readOptions As Boolean) As DevicePackage
+        Dim pkg As New DevicePackage
+        pkg.FullPath = Path.GetDirectoryName(dsmFile)
+        pkg.DsmFileName = Path.GetFileName(dsmFile)
+        pkg.GuidPackage = New Guid(Path.GetFileNameWithoutExtension(dsmFile))
+        Try
+            pkg.Manifest = DeviceManifest.Read(dsmFile)
+        Catch ex As PkgException
+            pkg.Manifest = Nothing
+        End Try
+        'логическое имя - путь папки пакета относительно корня
+        pkg.LogicalName = pkg.FullPath
+        If pkg.FullPath.StartsWith(rootPath) Then pkg.LogicalName = pkg.FullPath.Substring(rootPath.Length + 1)
+        If readOptions AndAlso File.Exists(Path.Combine(pkg.FullPath, "option.xml")) Then pkg.Options = New DeviceManifestOption(Path.Combine(pkg.FullPath, "option.xml"))
+        Return pkg
+    End Function
+
 
 End Class

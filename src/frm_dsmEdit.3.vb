@@ -35,7 +35,7 @@ Partial Public Class frm_dsmEdit
             Else
                 cmbFlags.SelectedIndex = 1
             End If
-            txtCpuId.Text = [Enum].GetName(GetType(OsImageBuilder.ImageParsers.ProcessorIdEnum), DSMData.Header.dwProcessorID)
+            txtCpuId.Text = [Enum].GetName(GetType(ProcessorIdEnum), DSMData.Header.dwProcessorID)
             ' In Visual Basic a comparison with "" is also true for Nothing, so a processor ID
             ' missing from ProcessorIdEnum shows as UNKNOWN.
             If txtCpuId.Text = "" Then txtCpuId.Text = "UNKNOWN"
@@ -98,21 +98,21 @@ Partial Public Class frm_dsmEdit
                         ' Each side is reduced to "present or absent", so a mismatch in either
                         ' direction is reported. The same applies to the S attribute and to the L
                         ' and K flags below.
-                        If ((ReadModule.FileAttributes And FileAttributes.Hidden) = 0) <> ((fe.Flags And FileFlagsEnum.TF_HIDDEN) = 0) Then
+                        If ((ReadModule.FileAttributes And FileAttributes.Hidden) = 0) <> ((fe.Flags And FileFlagsEnum.TYPEFLAG_H) = 0) Then
                             If ss <> "" Then ss &= vbNewLine
                             ss &= "Атрибут H модуля отличается от записанного в FileEntry"
                         End If
-                        If ((ReadModule.FileAttributes And FileAttributes.System) = 0) <> ((fe.Flags And FileFlagsEnum.TF_SYSLIB) = 0) Then
+                        If ((ReadModule.FileAttributes And FileAttributes.System) = 0) <> ((fe.Flags And FileFlagsEnum.TYPEFLAG_S) = 0) Then
                             If ss <> "" Then ss &= vbNewLine
                             ss &= "Атрибут S модуля отличается от записанного в FileEntry"
                         End If
-                        If ReadModule.IsLow <> ((fe.Flags And FileFlagsEnum.TF_UPGRLIB) <> 0) Then
+                        If ReadModule.IsLow <> ((fe.Flags And FileFlagsEnum.TYPEFLAG_L) <> 0) Then
                             If ss <> "" Then ss &= vbNewLine
                             ss &= "Флаг L модуля отличается от записанного в FileEntry"
                         End If
                         ' nk.exe is left out of the K flag check.
                         If ReadModule.Name.ToLower <> "nk.exe" Then
-                            If ReadModule.IsKernelModule <> ((fe.Flags And FileFlagsEnum.TF_KERNELLIB) <> 0) Then
+                            If ReadModule.IsKernelModule <> ((fe.Flags And FileFlagsEnum.TYPEFLAG_K) <> 0) Then
                                 If ss <> "" Then ss &= vbNewLine
                                 ss &= "Флаг K модуля отличается от записанного в FileEntry"
                             End If
@@ -134,11 +134,11 @@ Partial Public Class frm_dsmEdit
                             ss &= "Размер файла отличается от размера записанного в FileEntry"
                             lvi.ImageKey = "Warning"
                         End If
-                        If (((_fileinfo.Attributes) And FileAttributes.Hidden) = 0) <> ((fe.Flags And FileFlagsEnum.TF_HIDDEN) = 0) Then
+                        If (((_fileinfo.Attributes) And FileAttributes.Hidden) = 0) <> ((fe.Flags And FileFlagsEnum.TYPEFLAG_H) = 0) Then
                             If ss <> "" Then ss &= vbNewLine
                             ss &= "Атрибут H файла отличается от записанного в FileEntry"
                         End If
-                        If (((_fileinfo.Attributes) And FileAttributes.System) = 0) <> ((fe.Flags And FileFlagsEnum.TF_SYSLIB) = 0) Then
+                        If (((_fileinfo.Attributes) And FileAttributes.System) = 0) <> ((fe.Flags And FileFlagsEnum.TYPEFLAG_S) = 0) Then
                             If ss <> "" Then ss &= vbNewLine
                             ss &= "Атрибут S файла отличается от записанного в FileEntry"
                         End If
@@ -278,7 +278,7 @@ AfterAddShName:
     ''' <summary>
     ''' Устанавливает или снимает флаги записанные в FileFlagsEnum у элементов файлового списка
     ''' </summary>
-    Private Sub SetFileEntryFlag(ByVal fEntryFlag As OsImageBuilder.ImageParsers.FileFlagsEnum, ByVal SetType As Boolean)
+    Private Sub SetFileEntryFlag(ByVal fEntryFlag As FileFlagsEnum, ByVal SetType As Boolean)
         For Vi As Integer = 0 To filesListView.SelectedIndices.Count - 1
             ' This relies on filesListView rows being in the same order as DSMData.Files, which
             ' RefreshFormData builds one row per entry in order. SelectedIndices and SelectedItems
@@ -406,7 +406,7 @@ AfterAddShName:
         If Not IsNothing(DSMData) Then DSMData = Nothing
         DSMFname = ""
         DSMFolder = ""
-        DSMData = New OsImageBuilder.ImageParsers.DeviceManifest
+        DSMData = New DeviceManifest
         DSMData.Name = "PACKAGE_NEW"
         DSMData.Canonical = True
         DSMData.OSVersion = Settings.DsmBuild.OsVersion
@@ -444,7 +444,7 @@ AfterAddShName:
         DependLCollection.Clear()
         ShadowCollection.Clear()
         ' The package name is the folder name, and every new manifest gets a fresh GUID.
-        DSMData = New OsImageBuilder.ImageParsers.DeviceManifest(Path.GetFileName(DSMFolder))
+        DSMData = New DeviceManifest(Path.GetFileName(DSMFolder))
         DSMData.PlatformID = Settings.DsmBuild.PlatformID
         DSMData.CPUIdentifier = Settings.DsmBuild.CpuId
         DSMData.OSVersion = Settings.DsmBuild.OsVersion

@@ -146,7 +146,7 @@ Partial Public Class frm_dsmEdit
         Dim fle As ManifestFileEntry = DSMData.Files.Item(filesListView.SelectedIndices(0))
         Dim fl As String = System.IO.Path.Combine(DSMFolder, fle.Name)
 
-        If (fle.Flags And FileFlagsEnum.TYPEFLAG_M) > 0 Then
+        If (fle.Flags And FileFlagsEnum.TYPEFLAG_MODULE) > 0 Then
             fl = Path.Combine(fl, "imageinfo.bin")
             If Not File.Exists(fl) Then
                 MsgBox("Не найден модуль " & fle.Name, MsgBoxStyle.Exclamation, formTitleText)
@@ -245,19 +245,19 @@ Partial Public Class frm_dsmEdit
                 ' A nonzero And result converts to True. After this step M and F are exclusive on
                 ' every entry whose file or module exists. Entries with nothing on disk keep their
                 ' old size and flags.
-                If (entry.Flags And FileFlagsEnum.TYPEFLAG_M) Then
+                If (entry.Flags And FileFlagsEnum.TYPEFLAG_MODULE) Then
                     If Not File.Exists(Path.Combine(fld, "imageinfo.bin")) Then Continue For
                     Dim pe As PEmoduleImage = PEmoduleImage.Read(fld, False, False)
                     entry.FileSize = pe.getImageTotalSize()
-                    entry.Flags = entry.Flags Or FileFlagsEnum.TYPEFLAG_M
-                    entry.Flags = entry.Flags And Not FileFlagsEnum.TYPEFLAG_F
+                    entry.Flags = entry.Flags Or FileFlagsEnum.TYPEFLAG_MODULE
+                    entry.Flags = entry.Flags And Not FileFlagsEnum.TYPEFLAG_FILE
                     pe = Nothing
                 Else
                     If Not File.Exists(fld) Then Continue For
                     Dim fi As New System.IO.FileInfo(fld)
                     entry.FileSize = fi.Length
-                    entry.Flags = entry.Flags Or FileFlagsEnum.TYPEFLAG_F
-                    entry.Flags = entry.Flags And Not FileFlagsEnum.TYPEFLAG_M
+                    entry.Flags = entry.Flags Or FileFlagsEnum.TYPEFLAG_FILE
+                    entry.Flags = entry.Flags And Not FileFlagsEnum.TYPEFLAG_MODULE
                     fi = Nothing
                 End If
             Next
@@ -267,7 +267,7 @@ Partial Public Class frm_dsmEdit
             If frm.SyncFlagsUpdateDSM Then
                 For Each entry As ManifestFileEntry In DSMData.Files
                     fld = System.IO.Path.Combine(DSMFolder, entry.Name)
-                    If (entry.Flags And FileFlagsEnum.TYPEFLAG_M) Then
+                    If (entry.Flags And FileFlagsEnum.TYPEFLAG_MODULE) Then
                         If Not File.Exists(Path.Combine(fld, "imageinfo.bin")) Then Continue For
                         ' For a module, H and S are taken from its imageinfo.bin, not from the
                         ' folder.
@@ -337,7 +337,7 @@ Partial Public Class frm_dsmEdit
             fld = System.IO.Path.Combine(DSMFolder, fle.Name)
             ' A module entry counts as present only if its folder holds imageinfo.bin; the folder
             ' alone is not enough.
-            If (fle.Flags And FileFlagsEnum.TYPEFLAG_M) > 0 Then fld = System.IO.Path.Combine(fld, "imageinfo.bin")
+            If (fle.Flags And FileFlagsEnum.TYPEFLAG_MODULE) > 0 Then fld = System.IO.Path.Combine(fld, "imageinfo.bin")
             ' Or evaluates both sides, so an entry whose name is in the exclude list is dropped
             ' even when its file exists. Exclude names were lower-cased above, so the match
             ' ignores case.

@@ -495,13 +495,13 @@ Partial Public Class frm_osBuilder
         ' A GUID that appears more than once in packages.sof gives a repeated entry here.
         For Each EachGuid In pkgListPriority
             For Each EachPkg In AllPackages.Values
-                If EachPkg.GuidPackage = EachGuid And EachPkg.Include And EachPkg(LangString) Then
+                If EachPkg.GuidPackage = EachGuid And EachPkg.Include And EachPkg.IncludeLang(LangString) Then
                     pkgListSelected.Add(EachPkg.GuidPackage)
                 End If
             Next
         Next
         For Each EachPkg In AllPackages.Values
-            If Not EachPkg.Include() Or Not EachPkg(LangString) Then Continue For
+            If Not EachPkg.Include() Or Not EachPkg.IncludeLang(LangString) Then Continue For
             If Not pkgListSelected.Contains(EachPkg.GuidPackage) Then
                 ' The SortedList key is the GUID text, so the tail of the list comes out in that
                 ' sorted order.

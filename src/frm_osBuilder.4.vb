@@ -321,7 +321,7 @@ ge_exit:
                 ' Index 0 of the option holds the main group, and indices from 1 up hold the
                 ' subgroups by position. Levels 1 and 3 therefore become subgroups 1 and 2, and
                 ' WriteConfig saves them as levels 1 and 2.
-                newOption(0) = CType(oGroup.GetByIndex(0), PackageGroupStructure)
+                newOption.SubGroup(0) = CType(oGroup.GetByIndex(0), PackageGroupStructure)
                 For i As Integer = 1 To oGroup.Count - 1
                     xGroup = CType(oGroup.GetByIndex(i), PackageGroupStructure)
                     newOption.SubGroupAdd(xGroup.GroupName, xGroup.GroupType, xGroup.GroupTip, xGroup.GroupDescription)
@@ -415,16 +415,16 @@ configread_exit:
                 If sPkg.Options.SubGroupsCount > 0 Then
                     For i As Integer = 1 To sPkg.Options.SubGroupsCount
                         ConfigWriter.WriteStartElement("Group")
-                        ConfigWriter.WriteAttributeString("name", sPkg.Options(i).GroupName)
+                        ConfigWriter.WriteAttributeString("name", sPkg.Options.SubGroup(i).GroupName)
                         ' Levels are written as the subgroup's position, starting at 1, so a saved
                         ' file always has consecutive levels.
                         ConfigWriter.WriteAttributeString("level", CStr(i))
-                        ConfigWriter.WriteAttributeString("type", CStr(CInt(sPkg.Options(i).GroupType)))
-                        If sPkg.Options(i).GroupTip <> "" Then
-                            ConfigWriter.WriteAttributeString("tip", sPkg.Options(i).GroupTip)
+                        ConfigWriter.WriteAttributeString("type", CStr(CInt(sPkg.Options.SubGroup(i).GroupType)))
+                        If sPkg.Options.SubGroup(i).GroupTip <> "" Then
+                            ConfigWriter.WriteAttributeString("tip", sPkg.Options.SubGroup(i).GroupTip)
                         End If
-                        If sPkg.Options(i).GroupDescription <> "" Then
-                            ConfigWriter.WriteAttributeString("desc", sPkg.Options(i).GroupDescription)
+                        If sPkg.Options.SubGroup(i).GroupDescription <> "" Then
+                            ConfigWriter.WriteAttributeString("desc", sPkg.Options.SubGroup(i).GroupDescription)
                         End If
                         ConfigWriter.WriteEndElement()
                     Next
@@ -533,8 +533,8 @@ configread_exit:
                     tNode.ToolTipText = pkg.Options.Tip
                 Else
                     tNode.StateImageIndex = 0
-                    tNode.Tag = pkg.Options(i)
-                    tNode.ToolTipText = pkg.Options(i).GroupTip
+                    tNode.Tag = pkg.Options.SubGroup(i)
+                    tNode.ToolTipText = pkg.Options.SubGroup(i).GroupTip
                 End If
                 tColl.Add(tNode)
                 CheckParentNodes(tNode)

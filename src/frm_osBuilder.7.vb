@@ -332,8 +332,8 @@ cer_3:
         Dim items() As String
         For Each pkg As DevicePackage In AllPackages.Values
             If pkg.Include Then
-                ' Only included packages for which pkg(LangString) is True are searched.
-                If pkg(LangString) Then
+                ' Only included packages for which pkg.IncludeLang(LangString) is True are searched.
+                If pkg.IncludeLang(LangString) Then
                     ' Only the top folder of each package is searched, so copies in subfolders are
                     ' not found.
                     items = Directory.GetFiles(pkg.FullPath, "initflashfiles.dat", IO.SearchOption.TopDirectoryOnly)

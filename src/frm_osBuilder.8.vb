@@ -167,7 +167,7 @@ Partial Public Class frm_osBuilder
     End Sub
 
     ''' <summary>
-    ''' Strikes out every package that pkg(languageId) reports as False, and recurses through groups
+    ''' Strikes out every package that pkg.IncludeLang(languageId) reports as False, and recurses through groups
     ''' at every depth. Each package node gets its own Font.
     ''' </summary>
     Private Sub RefreshPkgTreeLang(ByVal tNodes As TreeNodeCollection, ByVal languageId As String)
@@ -176,7 +176,7 @@ Partial Public Class frm_osBuilder
             If (tNode.Tag IsNot Nothing) AndAlso (tNode.Tag.GetType.Equals(GetType(DevicePackage))) Then
                 Dim pkg As DevicePackage = CType(tNode.Tag, DevicePackage)
                 Dim fStile As FontStyle
-                If (pkg(languageId)) = False Then
+                If (pkg.IncludeLang(languageId)) = False Then
                     fStile = FontStyle.Strikeout
                 Else
                     fStile = FontStyle.Regular

@@ -181,7 +181,7 @@ Public Class frm_portSys
                     ' Unless all packages are shown, new-only packages are kept only if they match
                     ' the port language, DPI and resolution.
                     If Settings.PortEngine.SysShowAllPackages = False Then
-                        If Not Pack2.Language(_portLang) Then
+                        If Not Pack2.IncludeLang(_portLang) Then
                             Continue For
                         End If
                         If Not Pack2.IncludeDpi(_portDpi) Then
