@@ -24,6 +24,8 @@ Partial Public Class frm_osBuilder
 
             ' Retrieve the node at the drop location.
             Dim targetNode As TreeNode = CType(sender, TreeView).GetNodeAt(targetPoint)
+            ' A drop onto empty space or onto a package has no group to take the node.
+            If targetNode Is Nothing OrElse Not TypeOf targetNode.Tag Is PackageGroupStructure Then Exit Sub
 
             'Определение исходного узла и клонирование для вставки
             tNodeSource = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
@@ -125,6 +127,18 @@ Partial Public Class frm_osBuilder
 
 
             End If
+        End If
+    End Sub
+
+    Private Sub PkgTreeView_ItemDrag(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles PkgTreeView.ItemDrag
+        DoDragDrop(e.Item, DragDropEffects.Move)
+    End Sub
+
+    Private Sub PkgTreeView_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles PkgTreeView.DragEnter
+        If e.Data.GetDataPresent("System.Windows.Forms.TreeNode", False) Then
+            e.Effect = DragDropEffects.Move
+        Else
+            e.Effect = DragDropEffects.None
         End If
     End Sub
 
