@@ -546,4 +546,63 @@ NoModulesFound:
         xForm = Nothing
     End Sub
 
+    Private Sub btnPkgTreePortSys_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPkgTreePortSys.Click
+        dlgFolderOpen.Description = btnPkgTreePortSys.Text
+        If dlgFolderOpen.ShowDialog() <> DialogResult.OK Then Exit Sub
+        Dim frm As New frm_portSys
+        frm.OldSysPath = sysPath
+        frm.NewSysPath = dlgFolderOpen.SelectedPath
+        frm.PortLang = LangString
+        frm.PortDpi = DpiString
+        frm.PortResH = ReshString
+        frm.PortResV = ResvString
+        If frm.ShowDialog() = DialogResult.OK Then btnPkgTreeRefresh_Click(sender, e)
+    End Sub
+
+    Private Sub btnPkgTreeAdvDsmCorrect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPkgTreeAdvDsmCorrect.Click
+        Dim frm As New frm_osBuilder_DsmSync
+        frm.DefaultVersion = GetDefaultVersions()
+        frm.ShowDialog()
+        btnPkgTreeRefresh_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Builds the registry of boot.rgu and the selected packages, in build order, and shows it.
+    ''' </summary>
+    Private Sub btnPkgTreePreviewRegistry_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPkgTreePreviewRegistry.Click
+        Dim rc As New RegComplex
+        rc.RootPath = RootPath
+        Dim tmpRgu As String = Path.Combine(toolPath, "preview.rgu")
+        Try
+            If LangString <> "" Then
+                SetBootRguLang(LangString, brguPath, tmpRgu)
+                rc.Import(tmpRgu, brguPath)
+            Else
+                rc.Import(brguPath)
+            End If
+            For Each pkgGUID As Guid In SelectedPkgList()
+                For Each pkg As DevicePackage In AllPackages.Values
+                    If pkg.GuidPackage <> pkgGUID Then Continue For
+                    For Each rguFile As String In Directory.GetFiles(pkg.FullPath, "*.rgu")
+                        rc.Import(rguFile)
+                    Next
+                    If Not Settings.ComplexRgu.ImportProvxml Then Continue For
+                    For Each xmlFile As String In Directory.GetFiles(pkg.FullPath, "*.provxml")
+                        Try
+                            rc.ConvertProvxml(xmlFile, tmpRgu)
+                            rc.Import(tmpRgu, xmlFile)
+                        Catch ex As Exception
+                            If Not Settings.ComplexRgu.IgnoreProvxmlErrors Then Throw
+                        End Try
+                    Next
+                Next
+            Next
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End Try
+        Dim frm As New frm_regView1(rc)
+        frm.Show()
+    End Sub
+
 End Class
