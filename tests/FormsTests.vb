@@ -1,0 +1,48 @@
+Imports System.Windows.Forms
+
+Namespace OsBuilder.Tests
+    Public Class FormsTests
+        ' Each form builds its controls from its .resx and My.Resources; one line per form.
+        <Theory>
+        <InlineData(GetType(Global.OsBuilder.frm_defcertsEdit))>
+        <InlineData(GetType(Global.OsBuilder.frm_dsmEdit_copy))>
+        <InlineData(GetType(Global.OsBuilder.frm_dsmEdit_sync))>
+        <InlineData(GetType(Global.OsBuilder.frm_moduleInfo))>
+        <InlineData(GetType(Global.OsBuilder.frm_moduleInfo_RelocDlg))>
+        <InlineData(GetType(Global.OsBuilder.frm_moduleInfo_RelocTable))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_About))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_Cleanup))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_Config_Exclude))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_Config_RecmodList))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_DlgGroup))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_DlgPackage))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_DsmSync))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_MergePackages))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_Settings))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_Settings_FAT32))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_Settings_LModules))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_Settings_LModules_Select))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_Settings_Slots))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_Settings_UModules))>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder_Settings_Utility))>
+        <InlineData(GetType(Global.OsBuilder.frm_pkgsofEdit))>
+        <InlineData(GetType(Global.OsBuilder.frm_pkgsofEdit_search1))>
+        <InlineData(GetType(Global.OsBuilder.frm_portSys))>
+        <InlineData(GetType(Global.OsBuilder.frm_portXip))>
+        <InlineData(GetType(Global.OsBuilder.frm_rebaseMain))>
+        <InlineData(GetType(Global.OsBuilder.frm_regFind1))>
+        <InlineData(GetType(Global.OsBuilder.frm_regView1))>
+        <InlineData(GetType(Global.OsBuilder.frm_regViewBin))>
+        <InlineData(GetType(Global.OsBuilder.frm_regViewDword))>
+        <InlineData(GetType(Global.OsBuilder.frm_regViewMulti))>
+        <InlineData(GetType(Global.OsBuilder.frm_regViewStr))>
+        <InlineData(GetType(Global.OsBuilder.frm_tplCustom))>
+        <InlineData(GetType(Global.OsBuilder.frm_tplMain))>
+        Public Sub FormOpens(formType As Type)
+            Using f As Form = CType(Activator.CreateInstance(formType, True), Form)
+                f.Show()
+                f.Close()
+            End Using
+        End Sub
+    End Class
+End Namespace
