@@ -393,6 +393,72 @@ cer_3:
         txtLog.Focus()
     End Sub
 
+    ''' <summary>
+    ''' Lists the selected packages in build order with the version each report takes: the
+    ''' manifest version, or the first value of the MASD key in the package's own .rgu.
+    ''' </summary>
+    Private Sub PkgVersions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPkgTreeDsmVersions.Click, btnPkgTreeHtcVersions.Click
+        Dim msg As String = ""
+        txtLog.Clear()
+        lblLogInfo.Text = CType(sender, ToolStripMenuItem).Text
+        For Each pkgGUID As Guid In SelectedPkgList()
+            For Each pkg As DevicePackage In AllPackages.Values
+                If pkg.GuidPackage <> pkgGUID Then Continue For
+                Dim ver As String = ""
+                If sender.Equals(btnPkgTreeDsmVersions) Then
+                    If pkg.Manifest IsNot Nothing Then ver = pkg.Manifest.Version.ToString Else ver = "Файл dsm пуст или повреждён"
+                Else
+                    Dim fRgu As String = Path.Combine(pkg.FullPath, pkg.GuidPackage.ToString & ".rgu")
+                    If File.Exists(fRgu) Then
+                        Dim rF As New RegComplex
+                        Try
+                            rF.Import(fRgu)
+                            Dim kI As Integer = rF.IndexOfKey("HKEY_LOCAL_MACHINE\SOFTWARE\OEM\MASD")
+                            If kI <> -1 AndAlso rF(kI).ParametersCount > 0 Then
+                                ver = (rF(kI).Parameter(0).Name & "=" & rF(kI).Parameter(0).Value).Replace("""", "")
+                            End If
+                        Catch ex As Exception
+                        End Try
+                    End If
+                End If
+                msg &= pkg.GuidPackage.ToString & " " & ver.PadRight(20) & " " & GetRelPath(pkg.FullPath) & vbNewLine
+            Next
+        Next
+        txtLog.Text = msg
+        txtLog.SelectionStart = 0
+        txtLog.SelectionLength = 0
+        txtLog.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Merges initflashfiles.dat and initflashfiles.txt of the selected packages as the build does,
+    ''' and opens the result.
+    ''' </summary>
+    Private Sub btnPkgTreeCheckIninflashfiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPkgTreeCheckIninflashfiles.Click
+        Dim NewInitList As String = vbNewLine
+        For Each pkgGUID As Guid In SelectedPkgList()
+            For Each pkg As DevicePackage In AllPackages.Values
+                If pkg.GuidPackage <> pkgGUID Then Continue For
+                Dim strInit As String = Path.Combine(pkg.FullPath, "initflashfiles.dat")
+                If File.Exists(strInit) Then NewInitList = File.ReadAllText(strInit, System.Text.Encoding.Unicode) & vbNewLine & NewInitList
+                Dim strTxtf As String = Path.Combine(pkg.FullPath, "initflashfiles.txt")
+                If File.Exists(strTxtf) Then NewInitList &= File.ReadAllText(strTxtf, System.Text.Encoding.Unicode) & vbNewLine
+            Next
+        Next
+        Dim strFileInitflash As String = Path.Combine(toolPath, "initflashfiles.dat")
+        File.WriteAllBytes(strFileInitflash, StringToBytes(NewInitList))
+        EditInitflashFile(strFileInitflash)
+    End Sub
+
+    Private Sub btnPkgTreeAdvCleanup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPkgTreeAdvCleanup.Click
+        Dim frm As New frm_osBuilder_Cleanup
+        frm.RootPath = RootPath
+        frm.OemPath = oemPath
+        frm.SysPath = sysPath
+        frm.ExtPath = extPath
+        frm.ShowDialog()
+    End Sub
+
     ' packages.sof
     Private Sub btnPkgTreeAdvPkgSof_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPkgTreeAdvPkgSof.Click
         Dim PkgSofPath As String = Path.Combine(metaPath, "packages.sof")
