@@ -484,9 +484,8 @@ Partial Public Class frm_dsmEdit
             For pos = 0 To buildFileList.Length - 1
                 mdlFld = Path.GetDirectoryName(buildFileList(pos))
                 Dim msi As PEmoduleImage = PEmoduleImage.Read(mdlFld, False, False)
-                ' Only images for which the default indexer called with True returns True are kept
-                ' for the list.
-                If msi(True) Then addList.Add(msi.Name.ToLower)
+                ' Only images that CanBeRelocated with LibOnly True are kept for the list.
+                If msi.CanBeRelocated(True) Then addList.Add(msi.Name.ToLower)
             Next
             If addList.Count <= 0 Then
                 msg = "В папке " & DSMFolder & " модулей для реконструкции не найдено."

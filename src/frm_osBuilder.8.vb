@@ -394,7 +394,7 @@ Partial Public Class frm_osBuilder
                 boolRecmodsExist = RecmodFiles.Length > 0
                 Dim cMenuTxt As String = "RECMOD (модулей: "
                 If boolRecmodsExist Then
-                    ' Unless NodesRecmodAll is set, only modules flagged fRecovery are counted,
+                    ' Unless NodesRecmodAll is set, only modules that CanBeRelocated are counted,
                     ' and the text shows flagged/total. For example, 2 of 5 gives "(модулей:
                     ' 2/5)". If none are flagged, the menu item stays hidden.
                     If Not boolRecmodsExeptAll Then
@@ -402,7 +402,7 @@ Partial Public Class frm_osBuilder
                         For i As Integer = 0 To RecmodFiles.Length - 1
                             Dim curPath As String = Path.GetDirectoryName(RecmodFiles(i))
                             Dim curMod As PEmoduleImage = PEmoduleImage.Read(curPath, False, False)
-                            If curMod.fRecovery = True Then RecmodShowImages.Add(curMod.Name.ToLower)
+                            If curMod.CanBeRelocated = True Then RecmodShowImages.Add(curMod.Name.ToLower)
                         Next
                         If RecmodShowImages.Count > 0 Then
                             cMenuTxt &= RecmodShowImages.Count & "/"

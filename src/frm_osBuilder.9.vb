@@ -150,7 +150,7 @@ Partial Public Class frm_osBuilder
                             For i As Integer = 0 To dsm.Length - 1
                                 Dim mPath As String = Path.GetDirectoryName(dsm(i))
                                 Dim mEmod As PEmoduleImage = PEmoduleImage.Read(mPath)
-                                If mEmod.isValid Then sl.Add(mEmod.Name.ToLower)
+                                If mEmod.CanBeRelocated Then sl.Add(mEmod.Name.ToLower)
                             Next
                             If sl.Count > 0 Then
                                 recmodText &= sl.Count & "/"
@@ -277,7 +277,7 @@ NoModulesFound:
             For i As Integer = 0 To imgList.Length - 1
                 Dim iFp As String = IO.Path.GetDirectoryName(imgList(i))
                 Dim iEModule As PEmoduleImage = PEmoduleImage.Read(iFp)
-                If iEModule.isValid Then imgConfigList.Add(iEModule.Name.ToLower)
+                If iEModule.CanBeRelocated Then imgConfigList.Add(iEModule.Name.ToLower)
             Next
             If imgConfigList.Count <= 0 Then GoTo NoModulesFound
             ms &= imgConfigList.Count & "/"
@@ -351,7 +351,7 @@ NoModulesFound:
             For i As Integer = 0 To imgList.Length - 1
                 Dim iFp As String = IO.Path.GetDirectoryName(imgList(i))
                 Dim iEModule As PEmoduleImage = PEmoduleImage.Read(iFp)
-                If iEModule.isValid Then imgConfigList.Add(iEModule.Name.ToLower)
+                If iEModule.CanBeRelocated Then imgConfigList.Add(iEModule.Name.ToLower)
             Next
             If imgConfigList.Count <= 0 Then GoTo NoModulesFound
             ms &= imgConfigList.Count & "/"

@@ -60,7 +60,7 @@ Public Class frm_osBuilder_Settings_LModules_Select
             img = PEmoduleImage.Read(IO.Path.GetDirectoryName(pf(i)), False, False)
 
             'esli visible i library
-            If img.IsLibrary And img.Visible Then
+            If img.IsLibrary And img.CanBeRelocated Then
                 itm = New ListViewItem(img.Name)
 
                 'proverka v DSM file

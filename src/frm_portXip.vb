@@ -607,7 +607,7 @@ xL3:
             End Try
             ' Measured before the filter below, so skipped modules still widen the log column.
             If mPkg.Name.Length > mNameMax Then mNameMax = mPkg.Name.Length
-            If mPkg(False) = False Then
+            If mPkg.CanBeRelocated(False) = False Then
                 mPkg = Nothing
                 Continue For
             End If
