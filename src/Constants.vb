@@ -140,6 +140,17 @@ Public Enum IMAGE_SCN_ENUM As UInteger
 End Enum
 #End Region
 
+#Region " PEsectionFlags "
+''' <summary>
+''' Extra o32_flags bits of ROM segments, in bits the PE section flags above leave unused.
+''' </summary>
+<Flags()> _
+Public Enum PEsectionFlags As UInteger
+    EXT_SEG_FLAG_LOADMAPPED = &H1
+    EXT_SEGFLAGS_NODATACOPY = &H2
+End Enum
+#End Region
+
 #Region " IMAGE_REL_TYPE"
 Public Enum IMAGE_REL_TYPE
     IMAGE_REL_BASED_ABSOLUTE = 0

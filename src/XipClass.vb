@@ -1058,10 +1058,10 @@ Partial Class XipClass
         ExtractResource(My.Resources.cecompr_nt, "cecompr_nt.dll", dir)
 
         My.Computer.FileSystem.CurrentDirectory = dir
-        ' Only the folder of fileName is used. The bundled tool always reads xip_new.bin from that
-        ' folder and writes xip_new.bin.xiporg next to it. The current directory is switched
-        ' because the tool works relative to it, and it is restored on every path.
-        res = Execute(Path.Combine(dir, "XIP2SRPX.exe"), "xip_new.bin", dir, False, "log.txt")
+        ' The bundled tool reads the file named in its argument from that folder and writes
+        ' <name>.xiporg next to it. The current directory is switched because the tool works
+        ' relative to it, and it is restored on every path.
+        res = Execute(Path.Combine(dir, "XIP2SRPX.exe"), Path.GetFileName(fileName), dir, False, "log.txt")
         If res = 0 Then
             My.Computer.FileSystem.CurrentDirectory = savedDir
             ' Any existing output with the target name is deleted first, because RenameFile does
@@ -1069,7 +1069,7 @@ Partial Class XipClass
             If File.Exists(Path.Combine(dir, xipto)) Then
                 File.Delete(Path.Combine(dir, xipto))
             End If
-            My.Computer.FileSystem.RenameFile(Path.Combine(dir, "xip_new.bin.xiporg"), xipto)
+            My.Computer.FileSystem.RenameFile(Path.Combine(dir, Path.GetFileName(fileName) & ".xiporg"), xipto)
 
             If SrpxHdr IsNot Nothing Then
                 ' SrpxHdr overwrites the start of the compressed output at offset 0.
