@@ -4,6 +4,8 @@ Namespace OsBuilder.Tests
     Public Class FormsTests
         ' Each form builds its controls from its .resx and My.Resources; one line per form.
         <Theory>
+        <InlineData(GetType(Global.OsBuilder.frm_osBuilder))>
+        <InlineData(GetType(Global.OsBuilder.frm_dsmEdit))>
         <InlineData(GetType(Global.OsBuilder.frm_defcertsEdit))>
         <InlineData(GetType(Global.OsBuilder.frm_dsmEdit_copy))>
         <InlineData(GetType(Global.OsBuilder.frm_dsmEdit_sync))>
