@@ -5,7 +5,11 @@
 ' stubs.exe, its first argument names the tool (or "updateserver").
 Module Program
     Function Main(ByVal args As String()) As Integer
-        Dim name As String = Path.GetFileNameWithoutExtension(Reflection.Assembly.GetEntryAssembly.Location).ToLower
+        ' The program may start it by a path joined with "\", which Mono passes on as it is; then
+        ' cereg400.dll and cecompr_nt.dll are looked for in that folder here.
+        Dim exe As String = Reflection.Assembly.GetEntryAssembly.Location.Replace("\"c, "/"c)
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve, Function(s, e) Reflection.Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(exe), New Reflection.AssemblyName(e.Name).Name & ".dll"))
+        Dim name As String = Path.GetFileNameWithoutExtension(exe).ToLower
         If name = "stubs" AndAlso args.Length > 0 Then name = args(0).ToLower : args = args.Skip(1).ToArray
         Try
             Select Case name
