@@ -1,38 +1,8 @@
 Namespace OsBuilder.Tests
     Public Class PEmoduleImageTests
-        ' A slot 0 library at 01F00000: S000 holds a fixup at offset 10 pointing to 01F01100,
-        ' S001 is the relocation section with that one fixup (rva 1010).
-        Private Shared Function NewModule() As String
-            Dim dir As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"), "test.dll")
-            Directory.CreateDirectory(dir)
-            Using bw As New BinaryWriter(File.Create(Path.Combine(dir, "imageinfo.bin")))
-                bw.Write(CUShort(2)) : bw.Write(CUShort(&H2102))
-                For Each v As UInteger In {&H1234UI, &H1F00000UI}
-                    bw.Write(v)
-                Next
-                bw.Write(CUShort(5)) : bw.Write(CUShort(2))
-                For Each v As UInteger In {&H10000UI, &H3000UI, &H300UI, &H40UI, &H4A000000UI}
-                    bw.Write(v)
-                Next
-                For i As UInteger = 0 To 8
-                    bw.Write(If(i = 5, &H2000UI, &H100UI + i)) : bw.Write(If(i = 5, &HCUI, &H10UI + i))
-                Next
-                bw.Write(CUShort(9)) : bw.Write(CUShort(0))
-                For Each v As UInteger In {&H1000UI, &H1000UI, &H200UI, 0UI, &H1F01000UI, &H60000020UI,
-                                           &HCUI, &H2000UI, &H10UI, 0UI, &H1F02000UI, &H42000040UI}
-                    bw.Write(v)
-                Next
-            End Using
-            Dim s0(&H1FF) As Byte
-            BitConverter.GetBytes(&H1F01100UI).CopyTo(s0, &H10)
-            File.WriteAllBytes(Path.Combine(dir, "S000"), s0)
-            File.WriteAllBytes(Path.Combine(dir, "S001"), New Byte() {0, 0, 3, 0, &H70, &H80, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0})
-            Return dir
-        End Function
-
         <Fact>
         Public Sub ImageInfoReadWriteRoundTrip()
-            Dim dir As String = NewModule()
+            Dim dir As String = SampleKitchen.NewModule(SampleKitchen.NewFolder())
             Dim before As Byte() = File.ReadAllBytes(Path.Combine(dir, "imageinfo.bin"))
             Dim img = Global.OsBuilder.PEmoduleImage.Read(dir, True)
             Assert.Equal(&H1F00000UI, img.e32_rom.e32_vbase)
@@ -48,7 +18,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub RebaseMovesVbaseAndFixup()
-            Dim dir As String = NewModule()
+            Dim dir As String = SampleKitchen.NewModule(SampleKitchen.NewFolder())
             Dim img = Global.OsBuilder.PEmoduleImage.Read(dir, True)
             img.Rebase(0UI, &H1E00000UI)
             img.Write()

@@ -1,0 +1,224 @@
+Namespace OsBuilder.Tests
+    ''' <summary>
+    ''' Маленькая кухня, записанная писателями самой программы: OEM, SYS (с пакетом Metadata,
+    ''' PhoneRedist и двумя языками BASE_LANG_), EXT, ROM\XIP с boot.rgu, ROM\xip.bin и шаблон ROM\ROM.tpl.
+    ''' </summary>
+    Public Class SampleKitchen
+        Private Const PhysFirst As UInteger = &H80000000UI
+
+        Public Shared ReadOnly GuidOemDrivers As New Guid("11111111-0000-0000-0000-000000000001")
+        Public Shared ReadOnly GuidOemApps As New Guid("11111111-0000-0000-0000-000000000002")
+        Public Shared ReadOnly GuidMetadata As New Guid("22222222-0000-0000-0000-000000000001")
+        Public Shared ReadOnly GuidOS As New Guid("22222222-0000-0000-0000-000000000002")
+        Public Shared ReadOnly GuidPhoneRedist As New Guid("22222222-0000-0000-0000-000000000003")
+        Public Shared ReadOnly GuidLang0409 As New Guid("22222222-0000-0000-0000-000000000409")
+        Public Shared ReadOnly GuidLang0419 As New Guid("22222222-0000-0000-0000-000000000419")
+        Public Shared ReadOnly GuidExtTool As New Guid("33333333-0000-0000-0000-000000000001")
+
+        Public Shared Function NewFolder() As String
+            Dim dir As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"))
+            Directory.CreateDirectory(dir)
+            Return dir
+        End Function
+
+        ''' <summary>
+        ''' Модуль слота 0 по 01F00000 в папке dir\name: S000 с одной поправкой по смещению 10 на 01F01100,
+        ''' S001 - секция релокаций с этой поправкой (rva 1010).
+        ''' </summary>
+        Public Shared Function NewModule(ByVal dir As String, Optional ByVal name As String = "test.dll") As String
+            dir = Path.Combine(dir, name)
+            Directory.CreateDirectory(dir)
+            Using bw As New BinaryWriter(File.Create(Path.Combine(dir, "imageinfo.bin")))
+                bw.Write(CUShort(2)) : bw.Write(CUShort(&H2102))
+                For Each v As UInteger In {&H1234UI, &H1F00000UI}
+                    bw.Write(v)
+                Next
+                bw.Write(CUShort(5)) : bw.Write(CUShort(2))
+                For Each v As UInteger In {&H10000UI, &H3000UI, &H300UI, &H40UI, &H4A000000UI}
+                    bw.Write(v)
+                Next
+                For i As UInteger = 0 To 8
+                    bw.Write(If(i = 5, &H2000UI, &H100UI + i)) : bw.Write(If(i = 5, &HCUI, &H10UI + i))
+                Next
+                bw.Write(CUShort(9)) : bw.Write(CUShort(0))
+                For Each v As UInteger In {&H1000UI, &H1000UI, &H200UI, 0UI, &H1F01000UI, &H60000020UI,
+                                           &HCUI, &H2000UI, &H10UI, 0UI, &H1F02000UI, &H42000040UI}
+                    bw.Write(v)
+                Next
+            End Using
+            Dim s0(&H1FF) As Byte
+            BitConverter.GetBytes(&H1F01100UI).CopyTo(s0, &H10)
+            File.WriteAllBytes(Path.Combine(dir, "S000"), s0)
+            File.WriteAllBytes(Path.Combine(dir, "S001"), New Byte() {0, 0, 3, 0, &H70, &H80, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0})
+            Return dir
+        End Function
+
+        ''' <summary>
+        ''' XIP в раскладке frm_portXip: заголовок раздела, ROMHDR, TOC модулей и файлов, e32/o32,
+        ''' данные секций, запись копирования и имена; nk.exe с одной секцией (sec0), файл - манифест.
+        ''' </summary>
+        Public Shared Function WriteXip(ByVal dir As String, ByVal sec0 As Byte()) As String
+            Dim m As New Global.OsBuilder.DeviceManifest("Pkg")
+            m.GuidPackage = Guid.NewGuid()
+            m.Version = New Global.OsBuilder.VersionInfo(5, 2, 1, 21234)
+            m.AddFile("a.txt", &H10000000UI, 0UI, 12UI)
+            m.Write(dir)
+
+            Dim phdr(4095) As Byte
+            Text.Encoding.ASCII.GetBytes("ECEC").CopyTo(phdr, 64)
+            File.WriteAllBytes(Path.Combine(dir, "parthdr.bin"), phdr)
+            Dim partHDR = Global.OsBuilder.PartHeaderClass.Read(Path.Combine(dir, "parthdr.bin"))
+            partHDR.RomHdrOffset = &H1000UI
+            partHDR.RomHdrAddr = PhysFirst + &H1000UI
+
+            Dim hdr As New Global.OsBuilder.RomHeaderClass
+            hdr.physFirst = PhysFirst : hdr.physLast = PhysFirst + &H4000UI
+            hdr.RAMStart = &H81000000UI : hdr.RAMEnd = &H82000000UI
+            hdr.modules = 1 : hdr.files = 1 : hdr.CopyEntries = 1 : hdr.CopyOffset = PhysFirst + &H1200UI
+
+            ' Модуль nk.exe в папке, как его читает frm_portXip: imageinfo.bin (e32 и одна o32) и S000
+            Dim nkDir As String = Path.Combine(dir, "nk.exe")
+            Directory.CreateDirectory(nkDir)
+            Using iw As New BinaryWriter(File.Create(Path.Combine(nkDir, "imageinfo.bin")))
+                iw.Write(CUShort(1)) : iw.Write(CUShort(0)) : iw.Write(0UI) : iw.Write(&H80100000UI)
+                iw.Write(CUShort(5)) : iw.Write(CUShort(2))
+                iw.Write(New Byte(111 - 16) {})
+                For Each v As UInteger In {&H200UI, &H1000UI, CUInt(sec0.Length), PhysFirst + &H2000UI, &H81000000UI, &HC0000040UI}
+                    iw.Write(v)
+                Next
+            End Using
+            File.WriteAllBytes(Path.Combine(nkDir, "S000"), sec0)
+            Dim pkg = Global.OsBuilder.PEmoduleImage.Read(nkDir, True)
+            Dim o32 = pkg.o32_rom(0)
+            Dim mEntry As New Global.OsBuilder.ModuleEntryClass
+            mEntry.ModuleName = "nk.exe" : mEntry.E32Offset = PhysFirst + &H1300UI : mEntry.O32Offset = PhysFirst + &H1370UI
+            mEntry.NameOffset = PhysFirst + &H1400UI : mEntry.LoadOffset = o32.o32_dataptr
+            Dim ce = o32.CopyEntry
+
+            Dim fEntry As New Global.OsBuilder.FileEntryClass(New FileInfo(m.FileName))
+            fEntry.LoadOffset = PhysFirst + &H3000UI : fEntry.FileNameOffset = PhysFirst + &H1410UI
+
+            Dim xipFile As String = Path.Combine(dir, "xip_new.bin")
+            Using bw As New BinaryWriter(File.Create(xipFile), Text.Encoding.Unicode)
+                bw.Write(New Byte(&H3FFF) {})
+                bw.BaseStream.Position = 0 : partHDR.Write(bw)
+                bw.BaseStream.Position = partHDR.RomHdrOffset : hdr.Write(bw)
+                mEntry.Write(bw)
+                fEntry.Write(bw)
+                bw.BaseStream.Position = mEntry.E32Offset - PhysFirst : pkg.e32_rom.Write(bw)
+                bw.BaseStream.Position = mEntry.O32Offset - PhysFirst : o32.Write(bw)
+                bw.BaseStream.Position = o32.o32_dataptr - PhysFirst : bw.Write(pkg.Section(0))
+                bw.BaseStream.Position = mEntry.NameOffset - PhysFirst : mEntry.WriteName(bw)
+                bw.BaseStream.Position = hdr.CopyOffset - PhysFirst : ce.Write(bw)
+                bw.BaseStream.Position = fEntry.LoadOffset - PhysFirst : bw.Write(File.ReadAllBytes(m.FileName))
+                bw.BaseStream.Position = fEntry.FileNameOffset - PhysFirst : fEntry.WriteName(bw)
+            End Using
+            Return xipFile
+        End Function
+
+        ''' <summary>
+        ''' Пакет: папка с файлами (имя - содержимое), модулями (копии модуля moduleDir под данными именами),
+        ''' манифестом &lt;guid&gt;.dsm и, если дана группа, option.xml.
+        ''' </summary>
+        Private Shared Sub WritePackage(ByVal pkgDir As String, ByVal g As Guid, ByVal name As String, ByVal group As String,
+                                        ByVal files As Dictionary(Of String, String), ByVal moduleDir As String, ParamArray modules As String())
+            Directory.CreateDirectory(pkgDir)
+            Dim m As New Global.OsBuilder.DeviceManifest(name)
+            m.GuidPackage = g
+            m.Version = New Global.OsBuilder.VersionInfo(5, 2, 1, 21234)
+            For Each f In files
+                ' .rgu пишутся в UTF-16, как их ждёт rgucomp
+                File.WriteAllText(Path.Combine(pkgDir, f.Key), f.Value, If(f.Key.EndsWith(".rgu"), Text.Encoding.Unicode, Text.Encoding.Default))
+                m.AddFile(Path.Combine(pkgDir, f.Key))
+            Next
+            For Each modName As String In modules
+                Dim img = Global.OsBuilder.PEmoduleImage.Read(Path.Combine(moduleDir, modName), True)
+                img.Write(pkgDir)
+                m.AddModule(Path.Combine(pkgDir, modName))
+            Next
+            m.Write(pkgDir)
+            If group <> "" Then
+                Dim opt As New Global.OsBuilder.DeviceManifestOption(g.ToString, name, group, True)
+                opt.Write(Path.Combine(pkgDir, "option.xml"))
+            End If
+        End Sub
+
+        Private Shared Function Rgu(ByVal key As String) As String
+            Return "REGEDIT4" & vbCrLf & vbCrLf & "[HKEY_LOCAL_MACHINE\" & key & "]" & vbCrLf & """Value""=dword:00000001" & vbCrLf & vbCrLf
+        End Function
+
+        ''' <summary>
+        ''' Пишет кухню в папку root и возвращает root.
+        ''' </summary>
+        Public Shared Function Write(ByVal root As String) As String
+            Directory.CreateDirectory(root)
+            Dim work As String = Path.Combine(root, "Temp", "sample")
+            Directory.CreateDirectory(work)
+            NewModule(work, "drv.dll")
+            ' ril.dll несёт строку версии CE, которую OpenRootFolder ищет в SYS\...\PhoneRedist\ril.dll\S000
+            Dim ril As String = NewModule(work, "ril.dll")
+            Dim s0(&H1FF) As Byte
+            Text.Encoding.Unicode.GetBytes("Windows CE: (0x5) (0x2) (21234) (2008-05-01 12:00:00)" & Chr(0)).CopyTo(s0, &H40)
+            File.WriteAllBytes(Path.Combine(ril, "S000"), s0)
+
+            Dim oem As String = Path.Combine(root, "OEM")
+            Dim sys As String = Path.Combine(root, "SYS")
+            WritePackage(Path.Combine(oem, "OEM_Drivers"), GuidOemDrivers, "OEM_Drivers", "Drivers",
+                         New Dictionary(Of String, String) From {
+                            {GuidOemDrivers.ToString & ".rgu", Rgu("Drivers\Sample")},
+                            {"initflashfiles.txt", "Directory(""\Windows\Start Menu""):-File(""Sample.lnk"",""\Windows\sample.lnk"")" & vbCrLf},
+                            {"sample.lnk", "#22#\windows\sample.exe"}}, work, "drv.dll")
+            WritePackage(Path.Combine(oem, "OEM_Apps"), GuidOemApps, "OEM_Apps", "Apps",
+                         New Dictionary(Of String, String) From {{"app.txt", "app"}}, work)
+            WritePackage(Path.Combine(sys, "OS"), GuidOS, "OS", "",
+                         New Dictionary(Of String, String) From {
+                            {GuidOS.ToString & ".rgu", Rgu("System\Sample")}, {"os.txt", "os"}}, work)
+            WritePackage(Path.Combine(sys, "PhoneRedist"), GuidPhoneRedist, "PhoneRedist", "", New Dictionary(Of String, String), work, "ril.dll")
+            WritePackage(Path.Combine(sys, "BASE_LANG_0409"), GuidLang0409, "BASE_LANG_0409", "",
+                         New Dictionary(Of String, String) From {{"lang0409.txt", "en"}}, work)
+            WritePackage(Path.Combine(sys, "BASE_LANG_0419"), GuidLang0419, "BASE_LANG_0419", "",
+                         New Dictionary(Of String, String) From {{"lang0419.txt", "ru"}}, work)
+            WritePackage(Path.Combine(root, "EXT", "EXT_Tool"), GuidExtTool, "EXT_Tool", "Apps",
+                         New Dictionary(Of String, String) From {{"tool.txt", "tool"}}, work)
+
+            ' Metadata: packages.sof - GUID подряд, packages.cif - GUID и приоритет
+            Dim meta As String = Path.Combine(sys, "Metadata")
+            WritePackage(meta, GuidMetadata, "Metadata", "", New Dictionary(Of String, String), work)
+            Dim order As Guid() = {GuidMetadata, GuidOS, GuidPhoneRedist, GuidLang0409, GuidLang0419, GuidOemDrivers, GuidOemApps, GuidExtTool}
+            Using sof As FileStream = File.Create(Path.Combine(meta, "packages.sof")), cif As New BinaryWriter(File.Create(Path.Combine(meta, "packages.cif")))
+                For Each g As Guid In order
+                    sof.Write(g.ToByteArray, 0, 16)
+                    cif.Write(g.ToByteArray) : cif.Write(3UI)
+                Next
+            End Using
+
+            ' ROM: XIP с boot.rgu, xip.bin и шаблон с разделами XIP и IMGFS
+            Dim rom As String = Path.Combine(root, "ROM")
+            Directory.CreateDirectory(Path.Combine(rom, "XIP"))
+            File.WriteAllText(Path.Combine(rom, "XIP", "boot.rgu"), Rgu("init"), Text.Encoding.Unicode)
+            Dim xip As String = WriteXip(work, New Byte(&HFF) {})
+            File.Copy(xip, Path.Combine(rom, "xip.bin"))
+            Dim imgfs(&H1FFF) As Byte
+            Global.OsBuilder.mdl_CommonFunctions.Sign_IMGFS.CopyTo(imgfs, 0)
+            File.WriteAllBytes(Path.Combine(work, "imgfs.bin"), imgfs)
+            Dim tpl As New Global.OsBuilder.RomClass(512, 64)
+            tpl.partAdd(35, xip)
+            tpl.partAdd(37, Path.Combine(work, "imgfs.bin"))
+            tpl.WriteRomFile(Path.Combine(rom, "ROM.tpl"))
+
+            Directory.Delete(Path.Combine(root, "Temp"), True)
+            Return root
+        End Function
+
+        ''' <summary>
+        ''' Для ручных запусков: OSB_SAMPLE_KITCHEN=папка dotnet test --filter WriteSampleKitchen
+        ''' </summary>
+        <Fact>
+        Public Sub WriteSampleKitchen()
+            Dim dir As String = Environment.GetEnvironmentVariable("OSB_SAMPLE_KITCHEN")
+            If String.IsNullOrEmpty(dir) Then Return
+            Write(dir)
+            Assert.True(File.Exists(Path.Combine(dir, "ROM", "ROM.tpl")))
+        End Sub
+    End Class
+End Namespace
