@@ -133,7 +133,7 @@ Partial Public Class frm_osBuilder
             End If
 
             'проверка на наличие папки Meta
-            Dim directories() As String = Directory.GetDirectories(sysPath, "metadata", SearchOption.AllDirectories)
+            Dim directories() As String = Directory.GetDirectories(sysPath, "*", SearchOption.AllDirectories).Where(Function(d) Path.GetFileName(d).ToLower = "metadata").ToArray
 
             ' No GoTo here: a missing or ambiguous Metadata package falls through past End If to
             ' FinishWithoutDataFolder. Exactly one folder named metadata must exist anywhere under
@@ -357,7 +357,7 @@ OpenDirSkip:
                     End If
                 Next
                 'Начальные параметры
-                Dim cpyDir As String() = Directory.GetDirectories(sysPath, "phoneredist", SearchOption.AllDirectories)
+                Dim cpyDir As String() = Directory.GetDirectories(sysPath, "*", SearchOption.AllDirectories).Where(Function(d) Path.GetFileName(d).ToLower = "phoneredist").ToArray
                 If cpyDir.Length <> 0 Then
                     Dim cpyIni As String = Path.Combine(cpyDir(0), "ril.dll")
                     cpyIni = Path.Combine(cpyIni, "S000")
