@@ -435,9 +435,15 @@ cer_3:
     ''' and opens the result.
     ''' </summary>
     Private Sub btnPkgTreeCheckIninflashfiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPkgTreeCheckIninflashfiles.Click
+        Dim strFileInitflash As String = Path.Combine(toolPath, "initflashfiles.dat")
+        File.WriteAllBytes(strFileInitflash, StringToBytes(MergeInitflashfiles(SelectedPkgList(), AllPackages.Values)))
+        EditInitflashFile(strFileInitflash)
+    End Sub
+
+    Friend Shared Function MergeInitflashfiles(ByVal lstPkg As List(Of Guid), ByVal packages As IEnumerable(Of DevicePackage)) As String
         Dim NewInitList As String = vbNewLine
-        For Each pkgGUID As Guid In SelectedPkgList()
-            For Each pkg As DevicePackage In AllPackages.Values
+        For Each pkgGUID As Guid In lstPkg
+            For Each pkg As DevicePackage In packages
                 If pkg.GuidPackage <> pkgGUID Then Continue For
                 Dim strInit As String = Path.Combine(pkg.FullPath, "initflashfiles.dat")
                 If File.Exists(strInit) Then NewInitList = File.ReadAllText(strInit, System.Text.Encoding.Unicode) & vbNewLine & NewInitList
@@ -445,10 +451,8 @@ cer_3:
                 If File.Exists(strTxtf) Then NewInitList &= File.ReadAllText(strTxtf, System.Text.Encoding.Unicode) & vbNewLine
             Next
         Next
-        Dim strFileInitflash As String = Path.Combine(toolPath, "initflashfiles.dat")
-        File.WriteAllBytes(strFileInitflash, StringToBytes(NewInitList))
-        EditInitflashFile(strFileInitflash)
-    End Sub
+        Return NewInitList
+    End Function
 
     Private Sub btnPkgTreeAdvCleanup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPkgTreeAdvCleanup.Click
         Dim frm As New frm_osBuilder_Cleanup
@@ -458,6 +462,51 @@ cer_3:
         frm.ExtPath = extPath
         frm.ShowDialog()
     End Sub
+
+    ' Тайм-бомба
+    Private Sub btnPkgTreeAdvTimeBomb_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPkgTreeAdvTimeBomb.Click
+        Dim fileName As String = Path.Combine(RootPath, Settings.OsBuilder.TimeBombFileRelPath)
+        txtLog.Clear()
+        lblLogInfo.Text = btnPkgTreeAdvTimeBomb.Text
+        If Not File.Exists(fileName) Then
+            txtLog.AppendText("Не найден файл " & GetRelPath(fileName) & vbNewLine)
+            Exit Sub
+        End If
+        txtLog.AppendText(GetRelPath(fileName) & vbNewLine & RemoveTimeBomb(fileName))
+    End Sub
+
+    ''' <summary>
+    ''' Replaces every occurrence of each "find;replace" hex pair in fileName and returns the log
+    ''' lines. Auto search looks for the year constant of the check: BL followed by
+    ''' MOV Rd, #2000 (bytes EB 7D dE A0 E3), and puts 2992 (BB) in place of 2000, as the default
+    ''' pattern EB7D3EA0E309;EBBB3EA0E309 does for R3.
+    ''' </summary>
+    Friend Shared Function RemoveTimeBomb(ByVal fileName As String) As String
+        Dim msg As String = ""
+        Dim patterns As New ArrayList
+        If Settings.OsBuilder.TimeBombAutoSearch Then
+            For r As Integer = 0 To 12 'R0-R12
+                patterns.Add("EB7D" & Hex(r) & "EA0E3;EBBB" & Hex(r) & "EA0E3")
+            Next
+        Else
+            patterns = Settings.OsBuilder.TimeBomb
+        End If
+        For Each pattern As String In patterns
+            Dim sign() As String = pattern.Split(";"c)
+            Dim pos As Long = -1
+            Do
+                ' The file is closed before WriteBytesToFile opens it for writing.
+                Dim fStr As FileStream = File.OpenRead(fileName)
+                pos = FindSignature(pos + 1, fStr, stringToSign(sign(0)))
+                fStr.Close()
+                If pos = -1 Then Exit Do
+                WriteBytesToFile(fileName, stringToSign(sign(1)), pos)
+                msg &= "Найдено " & sign(0) & " по смещению " & HexSTR(pos) & ", заменено на " & sign(1) & vbNewLine
+            Loop
+        Next
+        If msg = "" Then msg = "Тайм-бомба не найдена" & vbNewLine
+        Return msg
+    End Function
 
     ' packages.sof
     Private Sub btnPkgTreeAdvPkgSof_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPkgTreeAdvPkgSof.Click
