@@ -680,7 +680,7 @@ Partial Public Class frm_osBuilder
     End If
 
     'Create unique Tempfolder
-    toolPath = My.Application.GetEnvironmentVariable("Temp") & "\" & "{" & Guid.NewGuid.ToString & "}"
+    toolPath = Path.Combine(My.Application.GetEnvironmentVariable("Temp"), "{" & Guid.NewGuid.ToString & "}")
     If Directory.Exists(toolPath) Then
       RemoveFolder(toolPath)
     End If

@@ -100,6 +100,12 @@ Partial Public Class frm_osBuilder
             If tNodeClone.Tag.GetType.Equals(GetType(PackageGroupStructure)) Then 'если перетаскиваем группу
                 Dim CloneGroup As PackageGroupStructure = CType(tNodeClone.Tag, PackageGroupStructure)
                 Dim TargetGroup As PackageGroupStructure = CType(targetNode.Tag, PackageGroupStructure)
+                ' A group dropped onto itself or onto one of its subgroups would be removed with its source.
+                Dim pNode As TreeNode = targetNode
+                Do Until pNode Is Nothing
+                    If pNode Is tNodeSource Then Exit Sub
+                    pNode = pNode.Parent
+                Loop
 
                 '--в дереве пакетов установлена настройка: проверять переключатели?--
                 If tNodeSource.TreeView.Equals(PkgTreeView) And Settings.OsBuilder.NodesCheckSwitches And tNodeSource.Level > 0 Then
