@@ -61,15 +61,14 @@ Public Class RegComplex
     End Sub
 
     ''' <summary>
-    ''' Removes every key whose uppercased name begins with this text, which includes all its
-    ''' subkeys. Removed keys go to DelCollection; SortedList.Add throws if the same name is already
-    ''' there.
+    ''' Removes the key with this name and all its subkeys. Removed keys go to DelCollection;
+    ''' SortedList.Add throws if the same name is already there.
     ''' </summary>
     Public Sub RemoveKey(ByVal name As String)
         Dim rKeyName As String = name.ToUpper
         Dim i As Integer = 0
         Do Until i >= Me.RegCollection.Count
-            If Me.RegCollection.GetKey(i).ToString.StartsWith(rKeyName) Then
+            If (Me.RegCollection.GetKey(i).ToString & "\").StartsWith(rKeyName & "\") Then
                 Dim rKey As RegKey = Me.RegCollection(Me.RegCollection.GetKey(i))
                 Me.DelCollection.Add(rKey.SimpleName, rKey)
                 ' i is not advanced, because RemoveAt shifts the next key into this index.

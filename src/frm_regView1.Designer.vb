@@ -226,6 +226,7 @@ Partial Class frm_regView1
         '
         'regTree
         '
+        Me.regTree.ContextMenuStrip = Me.cnt_Keys
         Me.regTree.Dock = System.Windows.Forms.DockStyle.Fill
         Me.regTree.HideSelection = False
         Me.regTree.ImageIndex = 0

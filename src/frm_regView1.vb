@@ -618,6 +618,19 @@ Public Class frm_regView1
 
         Dim rk As RegKey = CType(regTree.SelectedNode.Tag, RegKey)
         Dim nodeName As String = rk.SimpleName.ToUpper
+        ' The same keys as in cnt_KeysExport_Click, each written as a [-KEY] deletion line.
+        With New IO.StreamWriter(dlgFileSave.FileName, False, System.Text.Encoding.Unicode)
+            .WriteLine("REGEDIT4")
+            .WriteLine()
+            For i As Integer = 0 To RegKeys.KeysCount - 1
+                If RegKeys(i).SimpleName.ToUpper.StartsWith(nodeName) Then
+                    .WriteLine("[-" & RegKeys(i).SimpleName & "]")
+                End If
+            Next
+            .WriteLine()
+            .Flush()
+            .Close()
+        End With
 
     End Sub
 
