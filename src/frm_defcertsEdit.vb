@@ -79,7 +79,7 @@ Public Class frm_defcertsEdit
                 ReDim cbuff(io.Length - seekptr - 1)
                 io.Position = seekptr
                 io.Read(cbuff, 0, cbuff.Length)
-                reg_cert.Import(cbuff)
+                reg_cert = New X509Certificate(cbuff)
                 DefCertsData.Add(reg_cert)
                 'Перенос указателя на следующий сертификат
                 seekptr += reg_cert.GetRawCertData.Length
@@ -258,7 +258,7 @@ Public Class frm_defcertsEdit
                 Dim cbuff(io.Length - seekptr - 1) As Byte
                 io.Position = seekptr
                 io.Read(cbuff, 0, cbuff.Length)
-                reg_cert.Import(cbuff)
+                reg_cert = New X509Certificate(cbuff)
                 regCerts.Add(reg_cert)
                 'Перенос указателя на следующий сертификат
                 seekptr += reg_cert.GetRawCertData.Length
