@@ -1,0 +1,75 @@
+Imports System.Text
+
+Namespace OsBuilder.Tests
+    Public Class RegComplexTests
+        ' Файл .rgu пакета root\pkg в UTF-16, как его пишут кухни
+        Private Shared Function WriteRgu(ByVal root As String, ByVal pkg As String, ByVal name As String, ByVal ParamArray lines As String()) As String
+            Dim dir As String = Path.Combine(root, pkg)
+            Directory.CreateDirectory(dir)
+            Dim f As String = Path.Combine(dir, name)
+            File.WriteAllText(f, "REGEDIT4" & vbCrLf & vbCrLf & String.Join(vbCrLf, lines) & vbCrLf, Encoding.Unicode)
+            Return f
+        End Function
+
+        ' Три пакета: A задаёт ключи, B переопределяет Name из A, C удаляет ключ Old из A
+        Private Shared Function ImportThree(ByVal root As String) As Global.OsBuilder.RegComplex
+            Dim a = WriteRgu(root, "PkgA", "a.rgu",
+                "[HKEY_LOCAL_MACHINE\Software\Test]", """Name""=""Alpha""", """Count""=dword:00000001",
+                "[HKEY_LOCAL_MACHINE\Software\Old\Sub]", """X""=dword:2",
+                "[HKEY_LOCAL_MACHINE\Software\OldStuff]", """Keep""=dword:1",
+                "[HKEY_CURRENT_USER\ControlPanel]", """Volume""=dword:5")
+            Dim b = WriteRgu(root, "PkgB", "b.rgu", "[HKEY_LOCAL_MACHINE\Software\Test]", """Name""=""Beta""")
+            Dim c = WriteRgu(root, "PkgC", "c.rgu", "[-HKEY_LOCAL_MACHINE\Software\Old]")
+            Dim rc As New Global.OsBuilder.RegComplex
+            rc.RootPath = root
+            For Each f In {a, b, c}
+                rc.Import(f)
+            Next
+            Return rc
+        End Function
+
+        <Fact>
+        Public Sub ImportOfThreePackagesKeepsOverridesAndDeletions()
+            Dim rc = ImportThree(SampleKitchen.NewFolder())
+
+            Dim test = rc("HKEY_LOCAL_MACHINE\SOFTWARE\TEST")
+            Assert.Equal("""Beta""", test.Parameter("""Name""").Value)
+            Assert.Equal(Global.OsBuilder.RegValueType.REG_DWORD, test.Parameter("""Count""").Type)
+            Assert.True(test.ContainsUpdatedParameters)
+            Dim history = test.Parameter("""Name""").Updates.Cast(Of Global.OsBuilder.RegParamUpdateEntry)().ToList()
+            Assert.Equal({"""Alpha""", """Beta"""}, history.Select(Function(u) u.value).ToArray())
+            Assert.Equal({"PkgA", "PkgB"}, history.Select(Function(u) u.package).ToArray())
+            Assert.Equal({"a.rgu", "b.rgu"}, history.Select(Function(u) u.file).ToArray())
+            Assert.Equal({"4", "4"}, history.Select(Function(u) u.linenumber).ToArray())
+            Assert.False(rc("HKEY_CURRENT_USER\CONTROLPANEL").ContainsUpdatedParameters)
+
+            ' Удалён ключ Old со всеми подключами; соседний OldStuff с тем же началом имени остаётся
+            Assert.False(rc.KeyExists("HKEY_LOCAL_MACHINE\Software\Old"))
+            Assert.False(rc.KeyExists("HKEY_LOCAL_MACHINE\Software\Old\Sub"))
+            Assert.True(rc.KeyExists("HKEY_LOCAL_MACHINE\Software\OldStuff"))
+            ' Предки добавлены пустыми ключами: HKCU, HKCU\ControlPanel, HKLM, Software, OldStuff, Test
+            Assert.Equal(6, rc.KeysCount)
+        End Sub
+
+        <Fact>
+        Public Sub ExportRguWritesSortedKeysAndSplitsUserKeys()
+            Dim root = SampleKitchen.NewFolder()
+            Dim rc = ImportThree(root)
+            Dim all = Path.Combine(root, "all.rgu")
+            Dim def = Path.Combine(root, "default.rgu")
+            Dim usr = Path.Combine(root, "user.rgu")
+            rc.ExportRGU(all)
+            rc.ExportRGU(def, Global.OsBuilder.RegExportOptions.ExportForDefaultHV)
+            rc.ExportRGU(usr, Global.OsBuilder.RegExportOptions.ExportForUserHV)
+
+            Dim hkcu = {"[HKEY_CURRENT_USER]", "[HKEY_CURRENT_USER\ControlPanel]", """Volume""=dword:5"}
+            Dim hklm = {"[HKEY_LOCAL_MACHINE]", "[HKEY_LOCAL_MACHINE\Software]",
+                "[HKEY_LOCAL_MACHINE\Software\OldStuff]", """Keep""=dword:1",
+                "[HKEY_LOCAL_MACHINE\Software\Test]", """Count""=dword:00000001", """Name""=""Beta"""}
+            Dim head = {"REGEDIT4", ""}
+            Assert.Equal(head.Concat(hkcu).Concat(hklm).Concat({""}), File.ReadAllLines(all, Encoding.Unicode))
+            Assert.Equal(head.Concat(hklm).Concat({""}), File.ReadAllLines(def, Encoding.Unicode))
+            Assert.Equal(head.Concat(hkcu).Concat({""}), File.ReadAllLines(usr, Encoding.Unicode))
+        End Sub
+    End Class
+End Namespace
