@@ -58,9 +58,9 @@ Partial Class RomClass
         '    Сначала очищаем счетчики блоков
         For regIdx As Long = 0 To Me.FlashRegionEntriesQty - 1
             '   Пропущенный блок не трогать
-            If (Me.FlashRegionType(regIdx) = 2) And (Me.FlashRegionLogBlocks(regIdx) = &HFFFFFFFFUI) Then Continue For
-            ' Logical block counts are rebuilt from zero, except a FILESYS region holding
-            ' 0xFFFFFFFF.
+            If Me.FlashRegionType(regIdx) = 2 Then Continue For
+            ' Logical block counts are rebuilt from zero, except the FILESYS region: the FAT
+            ' partition is not counted below, so its count is kept as it is.
             Me.FlashRegionLogBlocks(regIdx) = 0
         Next
         '    Пересчитывам
