@@ -1,3 +1,6 @@
+' Формы Mono WinForms из двух потоков сразу зависают (эта форма и FormsTests), поэтому тесты идут по одному.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Namespace OsBuilder.Tests
     Public Class RebaseTests
         ' Дамп: .VM и .ROM, библиотека test.dll в слоте 1 (03F00000, фиксап в S000 на 03F01100) и
