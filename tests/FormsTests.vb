@@ -2,7 +2,6 @@ Imports System.Windows.Forms
 
 Namespace OsBuilder.Tests
     ' Mono's Windows Forms is not safe to use from two threads: classes that make forms share a collection.
-    <Collection("Forms")>
     Public Class FormsTests
         ' Each form builds its controls from its .resx and My.Resources; one line per form.
         <Theory>

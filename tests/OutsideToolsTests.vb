@@ -4,7 +4,6 @@ Imports Res = OsBuilder.My.Resources.Resources
 
 Namespace OsBuilder.Tests
     ' The round trips the program relies on through the tools it writes out of My.Resources.
-    <Collection("Forms")>
     Public Class OutsideToolsTests
         Private Shared Function NewFolder() As String
             Dim dir As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"))
