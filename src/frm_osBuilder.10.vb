@@ -773,7 +773,7 @@ BuildRgu:
         ' Packs the GUID-named .dsm and .rgu files from Packages into packages.cab.pkg, which is
         ' written inside the same folder. The second rgucomp run below then builds default.hv and
         ' user.hv.
-        res = Execute(Path.Combine(toolPath, "cabarc.exe"), "n " & Chr(34) & strRguPath & "\packages.cab.pkg" & Chr(34) & " packages\*-*-*-*-*.???", tempPath, True, "log.txt")
+        res = Execute(Path.Combine(toolPath, "cabarc.exe"), "n " & Chr(34) & strRguPath & "\packages.cab.pkg" & Chr(34) & " " & Path.Combine("packages", "*-*-*-*-*.???"), tempPath, True, "log.txt")
         If res <> 0 Then
             strPkgFirstNang = "Ошибка при создании packages.cab.pkg"
             txtLog.AppendText(vbNewLine & strPkgFirstNang & vbNewLine)

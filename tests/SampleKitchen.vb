@@ -15,6 +15,15 @@ Namespace OsBuilder.Tests
         Public Shared ReadOnly GuidLang0419 As New Guid("22222222-0000-0000-0000-000000000419")
         Public Shared ReadOnly GuidExtTool As New Guid("33333333-0000-0000-0000-000000000001")
 
+        ' Самоподписанный сертификат CN=OEM (DER) для OEM\oem.cer: сборка добавляет его в манифесты
+        Private Const OemCer As String =
+            "MIIBdDCCARmgAwIBAgIUekzIjMPkSljmhjece8KALPeAmiIwCgYIKoZIzj0EAwIwDjEMMAoGA1UEAwwDT0VNMCAXDTI2MTIxNDIx" &
+            "NTMxNVoYDzIxMjYxMTIwMjE1MzE1WjAOMQwwCgYDVQQDDANPRU0wWTATBgcqhkjOPQIBBggqhkjOPQMBBwNCAASE9CdYkh0Nzt6u" &
+            "8z2E13+ksnrfzn1xMHZKm9iLvKOWIq56uBmTx9zu4Bu9BDPVE4TCZOjGED3MKfxWmw4Fx1QRo1MwUTAdBgNVHQ4EFgQUR8LTyL56" &
+            "dFcIuD9IFKr2Vt5uAGcwHwYDVR0jBBgwFoAUR8LTyL56dFcIuD9IFKr2Vt5uAGcwDwYDVR0TAQH/BAUwAwEB/zAKBggqhkjOPQQD" &
+            "AgNJADBGAiEAkJFqme2NuResPW+QT8ny8IVNRrwxpfaI5zjS5JpUI9sCIQDr+h2igNmf5zk4FCJhUaE6wapgK5I5Ybrq5sj2ERbL" &
+            "xw=="
+
         Public Shared Function NewFolder() As String
             Dim dir As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"))
             Directory.CreateDirectory(dir)
@@ -74,6 +83,7 @@ Namespace OsBuilder.Tests
             Dim hdr As New Global.OsBuilder.RomHeaderClass
             hdr.physFirst = PhysFirst : hdr.physLast = PhysFirst + &H4000UI
             hdr.RAMStart = &H81000000UI : hdr.RAMEnd = &H82000000UI
+            hdr.dllFirst = &H1F00200UI : hdr.dllLast = &H2000000UI
             hdr.modules = 1 : hdr.files = 1 : hdr.CopyEntries = 1 : hdr.CopyOffset = PhysFirst + &H1200UI
 
             ' Модуль nk.exe в папке, как его читает frm_portXip: imageinfo.bin (e32 и одна o32) и S000
@@ -162,6 +172,8 @@ Namespace OsBuilder.Tests
             File.WriteAllBytes(Path.Combine(ril, "S000"), s0)
 
             Dim oem As String = Path.Combine(root, "OEM")
+            Directory.CreateDirectory(oem)
+            File.WriteAllBytes(Path.Combine(oem, "oem.cer"), Convert.FromBase64String(OemCer))
             Dim sys As String = Path.Combine(root, "SYS")
             WritePackage(Path.Combine(oem, "OEM_Drivers"), GuidOemDrivers, "OEM_Drivers", "Drivers",
                          New Dictionary(Of String, String) From {
@@ -200,6 +212,8 @@ Namespace OsBuilder.Tests
             File.Copy(xip, Path.Combine(rom, "xip.bin"))
             Dim imgfs(&H1FFF) As Byte
             Global.OsBuilder.mdl_CommonFunctions.Sign_IMGFS.CopyTo(imgfs, 0)
+            ' размер блока в заголовке IMGFS (смещение 36), по нему BuildImgfsFromDump выравнивает образ
+            BitConverter.GetBytes(&H1000UI).CopyTo(imgfs, 36)
             File.WriteAllBytes(Path.Combine(work, "imgfs.bin"), imgfs)
             Dim tpl As New Global.OsBuilder.RomClass(512, 64)
             tpl.partAdd(35, xip)
