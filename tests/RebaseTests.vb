@@ -1,5 +1,3 @@
-' Формы Mono WinForms из двух потоков сразу зависают (эта форма и FormsTests), поэтому тесты идут по одному.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Namespace OsBuilder.Tests
     Public Class RebaseTests
