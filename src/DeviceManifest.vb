@@ -363,6 +363,7 @@ Partial Public Class DeviceManifest
 
         Dim newDep As New DependentEntry
         newDep.guid = obj
+        newDep.size = CType(Marshal.SizeOf(newDep), UInteger)
         newDep.version.Major = version.Major
         newDep.version.Minor = version.Minor
         newDep.version.QFELevel = version.QFELevel
@@ -474,10 +475,10 @@ Partial Public Class DeviceManifest
             ' throw.
             While i < fileBytes.Length
                 ReDim certData(fileBytes.Length - i - 1)
-                certItem = New X509Certificate
                 ' Each import starts at offset i and is given every remaining byte of the file.
                 Array.Copy(fileBytes, i, certData, 0, fileBytes.Length - i)
-                certItem.Import(certData)
+                ' Import(Byte()) не работает в Mono, конструктор читает те же данные
+                certItem = New X509Certificate(certData)
                 CertCollection.Add(certItem)
                 ' Advancing by the imported certificate's raw length moves i to where the next
                 ' certificate begins.

@@ -296,7 +296,7 @@ AfterAddShName:
     Private Sub ClearFormData()
         'заголовки
         txtHdrSize.Text = ""
-        cmbFlags.SelectedIndex = 0
+        If DSMData Is Nothing Then cmbFlags.SelectedIndex = 0
         txtCpuId.Text = ""
         txtOsVer.Text = ""
         txtPlatformId.Text = ""

@@ -83,7 +83,7 @@ Class frm_moduleInfo
 
         mE32rom = mImage.e32_rom
         ''''''''''''''''''''''''''''''''''''''''''''''''''
-        grdO32.Rows.Clear()
+        grdE32Info.Rows.Clear()
         ''''''''''''''''''''''''''''''''''''''''''''''''''
         grdE32Info.Rows.Add(12)
         grdE32Info(0, 0).Value = "e32_objcnt"

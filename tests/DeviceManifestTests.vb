@@ -50,6 +50,7 @@ Namespace OsBuilder.Tests
             Assert.Equal(4096UI, dll.FileSize)
             Dim dep As Global.OsBuilder.DependentEntry = back.getDependentEntries(0)
             Assert.Equal(New Guid("11111111-2222-3333-4444-555555555555"), dep.guid)
+            Assert.Equal(28UI, dep.size)
             Assert.Equal(19000US, dep.version.BuildNumber)
             Assert.Equal(New Guid("66666666-7777-8888-9999-000000000000"), back.getShadowEntries(0))
             Assert.False(back.CertDamaged)
@@ -85,6 +86,15 @@ Namespace OsBuilder.Tests
             m.DeleteCertificate(m.Certificates(0))
             m.Write(dir)
             Assert.Equal(0, Global.OsBuilder.DeviceManifest.Read(m.FileName).Certificates.Count)
+        End Sub
+
+        <Fact>
+        Public Sub CertificateAddedFromCerFile()
+            Dim cer As String = Path.Combine(NewFolder(), "oem.cer")
+            File.WriteAllBytes(cer, Convert.FromBase64String(CertDer))
+            Dim m As New Global.OsBuilder.DeviceManifest("Pkg")
+            m.AddCertificateFromFile(cer)
+            Assert.Equal("CN=Test OEM", m.Certificates(0).Subject)
         End Sub
 
         <Fact>

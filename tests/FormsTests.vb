@@ -1,6 +1,7 @@
 Imports System.Windows.Forms
 
 Namespace OsBuilder.Tests
+    <Collection("Forms")>
     Public Class FormsTests
         ' Each form builds its controls from its .resx and My.Resources; one line per form.
         <Theory>

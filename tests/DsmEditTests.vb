@@ -1,0 +1,18 @@
+Namespace OsBuilder.Tests
+    <Collection("Forms")>
+    Public Class DsmEditTests
+        ' Манифест с флагами 1 открывается в редакторе с теми же флагами
+        <Fact>
+        Public Sub OpeningKeepsPackageFlags()
+            Dim dir As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"))
+            Directory.CreateDirectory(dir)
+            Dim m As New Global.OsBuilder.DeviceManifest("Pkg")
+            m.Flags = 1UI
+            m.Write(dir)
+            Using f As New Global.OsBuilder.frm_dsmEdit()
+                f.OpenDsm(m.FileName)
+                Assert.Equal(1UI, f.dmData.Flags)
+            End Using
+        End Sub
+    End Class
+End Namespace
