@@ -339,7 +339,7 @@ AfterAddShName:
             s.Flush()
             s.Close()
         End Using
-        cname = Path.Combine(My.Application.GetEnvironmentVariable("windir"), "SYSTEM32")
+        cname = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Windows), "SYSTEM32")
         cname = Path.Combine(cname, "rundll32.exe")
         ' The raw certificate bytes are handed to the Windows certificate viewer through rundll32.
         mdl_CommonFunctions.ExecWnd(cname, "cryptext.dll,CryptExtOpenCER " & cert_file, "")
