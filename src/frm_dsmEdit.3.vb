@@ -389,6 +389,7 @@ AfterAddShName:
                 Case MsgBoxResult.Yes
                     If DSMFullPath <> "" Then
                         'построение dsm
+                        If Not CheckFields() Then e.Cancel = True : Exit Sub
                         SaveDsm(DSMFullPath)
                     End If
                     ' Если dsm уже был построен, по запросу пользователя пробуем сохранить
