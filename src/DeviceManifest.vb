@@ -723,6 +723,7 @@ Partial Public Class DeviceManifest
             dsmBr.Close()
             dsmfs.Close()
         Catch ex As PkgException
+            If dsmfs IsNot Nothing Then dsmfs.Close()
             dsmBr = Nothing : dsmfs = Nothing : DSM = Nothing
             Throw New PkgException(ex.Message, ex.AdditionalCode)
         Catch iOExc As IOException

@@ -65,6 +65,7 @@ Namespace OsBuilder.Tests
             File.WriteAllBytes(m.FileName, bytes.Take(bytes.Length - 10).ToArray())
             Dim ex = Assert.Throws(Of Global.OsBuilder.PkgException)(Function() Global.OsBuilder.DeviceManifest.Read(m.FileName))
             Assert.Equal(Global.OsBuilder.PkgExceptionCodesEnum.NameDataIsInvalid, ex.AdditionalCode)
+            m.Write(dir) ' пересоздание повреждённого файла
         End Sub
 
         <Fact>
