@@ -296,7 +296,7 @@ AfterAddShName:
     Private Sub ClearFormData()
         'заголовки
         txtHdrSize.Text = ""
-        cmbFlags.SelectedIndex = 0
+        If DSMData Is Nothing Then cmbFlags.SelectedIndex = 0
         txtCpuId.Text = ""
         txtOsVer.Text = ""
         txtPlatformId.Text = ""
@@ -339,7 +339,7 @@ AfterAddShName:
             s.Flush()
             s.Close()
         End Using
-        cname = Path.Combine(My.Application.GetEnvironmentVariable("windir"), "SYSTEM32")
+        cname = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Windows), "SYSTEM32")
         cname = Path.Combine(cname, "rundll32.exe")
         ' The raw certificate bytes are handed to the Windows certificate viewer through rundll32.
         mdl_CommonFunctions.ExecWnd(cname, "cryptext.dll,CryptExtOpenCER " & cert_file, "")
@@ -389,6 +389,7 @@ AfterAddShName:
                 Case MsgBoxResult.Yes
                     If DSMFullPath <> "" Then
                         'построение dsm
+                        If Not CheckFields() Then e.Cancel = True : Exit Sub
                         SaveDsm(DSMFullPath)
                     End If
                     ' Если dsm уже был построен, по запросу пользователя пробуем сохранить
