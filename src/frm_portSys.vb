@@ -15,12 +15,12 @@ Public Class frm_portSys
     Private Sub frm_portSys_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Fits the grid to whole rows above the options box. Example: Top 492, header 40, row 22
         ' gives (492 - 4 - 40) \ 22 = 20 rows, so the height is 20 * 22 + 40 = 480.
-        grdBuilds.Height = (gbOptions.Top - 4 - grdBuilds.ColumnHeadersHeight) \ grdBuilds.RowTemplate.Height * grdBuilds.RowTemplate.Height + grdBuilds.ColumnHeadersHeight
+        grdBuilds.Height = ((gbOptions.Top - 4 - grdBuilds.ColumnHeadersHeight) \ grdBuilds.RowTemplate.Height) * grdBuilds.RowTemplate.Height + grdBuilds.ColumnHeadersHeight
     End Sub
 
     Private Sub frm_portSys_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' Same sizing as in Load.
-        grdBuilds.Height = (gbOptions.Top - 4 - grdBuilds.ColumnHeadersHeight) \ grdBuilds.RowTemplate.Height * grdBuilds.RowTemplate.Height + grdBuilds.ColumnHeadersHeight
+        grdBuilds.Height = ((gbOptions.Top - 4 - grdBuilds.ColumnHeadersHeight) \ grdBuilds.RowTemplate.Height) * grdBuilds.RowTemplate.Height + grdBuilds.ColumnHeadersHeight
     End Sub
 
     Private Sub frm_portSys_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown

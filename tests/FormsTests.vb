@@ -46,5 +46,16 @@ Namespace OsBuilder.Tests
                 Assert.NotNull(f)
             End Using
         End Sub
+
+        ' Port SYS: the package grid takes whole rows above the options box.
+        <Fact>
+        Public Sub PortSysGridFitsWholeRows()
+            Using f As New Global.OsBuilder.frm_portSys
+                f.Height += 30
+                Dim g As DataGridView = f.grdBuilds
+                Assert.Equal(0, (g.Height - g.ColumnHeadersHeight) Mod g.RowTemplate.Height)
+                Assert.InRange(f.gbOptions.Top - 4 - g.Height, 0, g.RowTemplate.Height - 1)
+            End Using
+        End Sub
     End Class
 End Namespace
