@@ -64,61 +64,85 @@ Namespace OsBuilder.Tests
 
         ''' <summary>
         ''' XIP в раскладке frm_portXip: заголовок раздела, ROMHDR, TOC модулей и файлов, e32/o32,
-        ''' данные секций, запись копирования и имена; nk.exe с одной секцией (sec0), файл - манифест.
+        ''' данные секций, запись копирования и имена. nk.exe - секция 0 (sec0, данные в RAM с
+        ''' записью копирования) и BSS; ossvcs.dll - библиотека слота 1 (03FF0000); файл - манифест
+        ''' с этими модулями. dllFirst и pExtensions - как их пишет frm_portXip.
         ''' </summary>
         Public Shared Function WriteXip(ByVal dir As String, ByVal sec0 As Byte()) As String
+            ' Модуль nk.exe в папке, как его читает frm_portXip: imageinfo.bin (e32 и две o32), S000 и пустая S001 (BSS)
+            Dim nkDir As String = Path.Combine(dir, "nk.exe")
+            Directory.CreateDirectory(nkDir)
+            Using iw As New BinaryWriter(File.Create(Path.Combine(nkDir, "imageinfo.bin")))
+                iw.Write(CUShort(2)) : iw.Write(CUShort(0)) : iw.Write(0UI) : iw.Write(&H80100000UI)
+                iw.Write(CUShort(5)) : iw.Write(CUShort(2))
+                iw.Write(New Byte(111 - 16) {})
+                For Each v As UInteger In {&H200UI, &H1000UI, CUInt(sec0.Length), PhysFirst + &H2000UI, &H81000000UI, &HC0000040UI,
+                                           &H1000UI, &H2000UI, 0UI, 0UI, &H81001000UI, &HC0000080UI}
+                    iw.Write(v)
+                Next
+            End Using
+            File.WriteAllBytes(Path.Combine(nkDir, "S000"), sec0)
+            File.WriteAllBytes(Path.Combine(nkDir, "S001"), New Byte() {})
+            Dim pkg = Global.OsBuilder.PEmoduleImage.Read(nkDir, True)
+            ' Библиотека слота 1: модуль NewModule, переадресованный программой на 03FF0000
+            Dim s1 = Global.OsBuilder.PEmoduleImage.Read(NewModule(dir, "ossvcs.dll"), True)
+            s1.Rebase(&H3FF0000UI, &H3FF0000UI)
+            s1.o32_rom(0).o32_dataptr = PhysFirst + &H4000UI : s1.o32_rom(1).o32_dataptr = PhysFirst + &H4200UI
+            s1.Write()
+
             Dim m As New Global.OsBuilder.DeviceManifest("Pkg")
             m.GuidPackage = Guid.NewGuid()
             m.Version = New Global.OsBuilder.VersionInfo(5, 2, 1, 21234)
             m.AddFile("a.txt", &H10000000UI, 0UI, 12UI)
+            m.AddModule(nkDir) : m.AddModule(s1.mPath)
             m.Write(dir)
 
             Dim phdr(4095) As Byte
             Text.Encoding.ASCII.GetBytes("ECEC").CopyTo(phdr, 64)
+            ' адрес ROMHDR лежит и в 4 байтах под pExtensions
+            BitConverter.GetBytes(PhysFirst + &H1000UI).CopyTo(phdr, &H1FC)
             File.WriteAllBytes(Path.Combine(dir, "parthdr.bin"), phdr)
             Dim partHDR = Global.OsBuilder.PartHeaderClass.Read(Path.Combine(dir, "parthdr.bin"))
             partHDR.RomHdrOffset = &H1000UI
             partHDR.RomHdrAddr = PhysFirst + &H1000UI
 
             Dim hdr As New Global.OsBuilder.RomHeaderClass
-            hdr.physFirst = PhysFirst : hdr.physLast = PhysFirst + &H4000UI
-            hdr.RAMStart = &H81000000UI : hdr.RAMEnd = &H82000000UI
+            hdr.physFirst = PhysFirst : hdr.physLast = PhysFirst + &H5000UI
+            hdr.RAMStart = &H81000000UI : hdr.RAMFree = &H81002000UI : hdr.RAMEnd = &H82000000UI
             hdr.dllFirst = &H1F00200UI : hdr.dllLast = &H2000000UI
-            hdr.modules = 1 : hdr.files = 1 : hdr.CopyEntries = 1 : hdr.CopyOffset = PhysFirst + &H1200UI
+            hdr.CPUType = Global.OsBuilder.ProcessorIdEnum.ARMV4I : hdr.pExtensions = PhysFirst + &H200UI
+            hdr.modules = 2 : hdr.files = 1 : hdr.CopyEntries = 1 : hdr.CopyOffset = PhysFirst + &H1200UI
 
-            ' Модуль nk.exe в папке, как его читает frm_portXip: imageinfo.bin (e32 и одна o32) и S000
-            Dim nkDir As String = Path.Combine(dir, "nk.exe")
-            Directory.CreateDirectory(nkDir)
-            Using iw As New BinaryWriter(File.Create(Path.Combine(nkDir, "imageinfo.bin")))
-                iw.Write(CUShort(1)) : iw.Write(CUShort(0)) : iw.Write(0UI) : iw.Write(&H80100000UI)
-                iw.Write(CUShort(5)) : iw.Write(CUShort(2))
-                iw.Write(New Byte(111 - 16) {})
-                For Each v As UInteger In {&H200UI, &H1000UI, CUInt(sec0.Length), PhysFirst + &H2000UI, &H81000000UI, &HC0000040UI}
-                    iw.Write(v)
-                Next
-            End Using
-            File.WriteAllBytes(Path.Combine(nkDir, "S000"), sec0)
-            Dim pkg = Global.OsBuilder.PEmoduleImage.Read(nkDir, True)
             Dim o32 = pkg.o32_rom(0)
             Dim mEntry As New Global.OsBuilder.ModuleEntryClass
             mEntry.ModuleName = "nk.exe" : mEntry.E32Offset = PhysFirst + &H1300UI : mEntry.O32Offset = PhysFirst + &H1370UI
             mEntry.NameOffset = PhysFirst + &H1400UI : mEntry.LoadOffset = o32.o32_dataptr
             Dim ce = o32.CopyEntry
+            Dim s1Entry As New Global.OsBuilder.ModuleEntryClass
+            s1Entry.ModuleName = "ossvcs.dll" : s1Entry.E32Offset = PhysFirst + &H1500UI : s1Entry.O32Offset = PhysFirst + &H1570UI
+            s1Entry.NameOffset = PhysFirst + &H1420UI : s1Entry.LoadOffset = s1.o32_rom(0).o32_dataptr
 
             Dim fEntry As New Global.OsBuilder.FileEntryClass(New FileInfo(m.FileName))
-            fEntry.LoadOffset = PhysFirst + &H3000UI : fEntry.FileNameOffset = PhysFirst + &H1410UI
+            fEntry.LoadOffset = PhysFirst + &H3000UI : fEntry.FileNameOffset = PhysFirst + &H1440UI
 
             Dim xipFile As String = Path.Combine(dir, "xip_new.bin")
             Using bw As New BinaryWriter(File.Create(xipFile), Text.Encoding.Unicode)
-                bw.Write(New Byte(&H3FFF) {})
+                bw.Write(New Byte(&H4FFF) {})
                 bw.BaseStream.Position = 0 : partHDR.Write(bw)
                 bw.BaseStream.Position = partHDR.RomHdrOffset : hdr.Write(bw)
                 mEntry.Write(bw)
+                s1Entry.Write(bw)
                 fEntry.Write(bw)
-                bw.BaseStream.Position = mEntry.E32Offset - PhysFirst : pkg.e32_rom.Write(bw)
-                bw.BaseStream.Position = mEntry.O32Offset - PhysFirst : o32.Write(bw)
-                bw.BaseStream.Position = o32.o32_dataptr - PhysFirst : bw.Write(pkg.Section(0))
-                bw.BaseStream.Position = mEntry.NameOffset - PhysFirst : mEntry.WriteName(bw)
+                For Each e In {New With {.Entry = mEntry, .Image = pkg}, New With {.Entry = s1Entry, .Image = s1}}
+                    bw.BaseStream.Position = e.Entry.E32Offset - PhysFirst : e.Image.e32_rom.Write(bw)
+                    For j As Integer = 0 To e.Image.e32_rom.e32_objcnt - 1
+                        bw.BaseStream.Position = e.Entry.O32Offset - PhysFirst + j * 24 : e.Image.o32_rom(j).Write(bw)
+                        If e.Image.o32_rom(j).o32_psize > 0 Then
+                            bw.BaseStream.Position = e.Image.o32_rom(j).o32_dataptr - PhysFirst : bw.Write(e.Image.Section(j))
+                        End If
+                    Next
+                    bw.BaseStream.Position = e.Entry.NameOffset - PhysFirst : e.Entry.WriteName(bw)
+                Next
                 bw.BaseStream.Position = hdr.CopyOffset - PhysFirst : ce.Write(bw)
                 bw.BaseStream.Position = fEntry.LoadOffset - PhysFirst : bw.Write(File.ReadAllBytes(m.FileName))
                 bw.BaseStream.Position = fEntry.FileNameOffset - PhysFirst : fEntry.WriteName(bw)
