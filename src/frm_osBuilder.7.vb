@@ -617,6 +617,7 @@ tpl_extr_brgu_err:
                 txtLog.AppendText("Файл boot.hv в XIP'е не найден, какой-то у Вас XIP с приветом :)" & vbNewLine)
             Else
                 txtLog.AppendText("Извлечение boot.hv...")
+                Directory.CreateDirectory(tplTempPath)
                 xip.DumpFile("boot.hv", tplTempPath)
                 txtLog.AppendText("Ok" & vbNewLine & "Конвертирование boot.hv в boot.rgu...")
 
@@ -633,12 +634,12 @@ tpl_extr_brgu_err:
 
         ' Clear
         xip = Nothing
-        ' Only the template source created the temporary folder, so only that branch removes it.
+        ' The template source and the boot.hv conversion use the temporary folder; it is removed after either.
         If Not sender.Equals(btnPkgTreeAdvXipExtractBrgu) Then
             ' Template - Advanced - Clear rom
             rom = Nothing
-            If Directory.Exists(tplTempPath) Then RemoveFolder(tplTempPath)
         End If
+        If Directory.Exists(tplTempPath) Then RemoveFolder(tplTempPath)
     End Sub
 
     ' Extract all XIP packages
