@@ -492,8 +492,8 @@ cstart:
     ''' an empty base means the current directory.
     ''' </summary>
     Private Shared Function IsInsideFolder(ByVal baseDir As String, ByVal target As String) As Boolean
-        Dim basePath As String = Path.GetFullPath(If(String.IsNullOrEmpty(baseDir), ".", baseDir)).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar
-        Dim fullPath As String = Path.GetFullPath(target)
+        Dim basePath As String = Path.GetFullPath(If(String.IsNullOrEmpty(baseDir), ".", baseDir.Replace("\"c, Path.DirectorySeparatorChar))).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar
+        Dim fullPath As String = Path.GetFullPath(target.Replace("\"c, Path.DirectorySeparatorChar))
         Return fullPath.Length > basePath.Length AndAlso fullPath.StartsWith(basePath, StringComparison.OrdinalIgnoreCase)
     End Function
 

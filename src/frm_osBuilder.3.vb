@@ -59,6 +59,9 @@ Partial Public Class frm_osBuilder
         xipBinPath = Path.Combine(romPath, "xip.bin")
 
         tplPath = ""
+        brguPath = ""
+        ceVersion = ""
+        buildString = UseBuild
         tempPath = Path.Combine(RootPath, "Temp")
 
         LangString = ""

@@ -173,6 +173,7 @@ ge_exit:
         Next
         ConfigExcludeList = Nothing
         ConfigExcludeList = New ArrayList
+        ConfigRecmodList = New ArrayList
 
         ConfigReader = New XmlTextReader(configFileName)
         ConfigReader.XmlResolver = Nothing

@@ -652,7 +652,7 @@ Partial Public Class frm_osBuilder
       ' affected.
       Dim current As String = My.Computer.FileSystem.CurrentDirectory
       My.Computer.FileSystem.CurrentDirectory = folderPath
-      ExecWnd("cmd.exe", folderPath, "")
+      ExecWnd(Environ("ComSpec"), folderPath, "")
       My.Computer.FileSystem.CurrentDirectory = current
     End If
   End Sub

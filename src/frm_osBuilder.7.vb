@@ -170,13 +170,12 @@ Partial Public Class frm_osBuilder
         ' Drops the first five characters of the item text. An item shorter than five characters
         ' makes Substring throw.
         opLang = opLang.Substring(5)
-        Me.LangString = opLang
 
         Dim PrevTplPath As String = tplPath
-        tplPath = GetTemplate(LangString)
-        ' LangString was set to opLang just above, so this exits whenever the template path has
-        ' not changed.
+        tplPath = GetTemplate(opLang)
+        ' Exits only when neither the language nor the template path has changed.
         If opLang = LangString And PrevTplPath = tplPath Then Exit Sub
+        Me.LangString = opLang
         If btnPkgTreeLang.Items.Count = 0 Then Exit Sub
 
         ' Menu - Template
