@@ -399,7 +399,7 @@ MicrosoftSignatoryNone:
                 My.Application.DoEvents()
             Next
             ' A missing .dsm file here raises an exception and ends the export.
-            File.Move(Path.Combine(DumpPath, Dsm.FileName & ".dsm"), Path.Combine(PkgPath, Dsm.FileName & ".dsm"))
+            File.Move(Dsm.FileName, Path.Combine(PkgPath, Path.GetFileName(Dsm.FileName)))
             If CreateCertsFolder Then
                 Directory.CreateDirectory(CertsPath)
                 For i = 0 To Dsm.Certificates.Count - 1
