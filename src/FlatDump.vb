@@ -208,12 +208,11 @@ Public Class FlatDump
             Dim cb() As Byte
             i = 0
             Do While pkgPosition < fs.Length
-                c = New X509Certificate
                 ReDim cb(fs.Length - pkgPosition - 1)
                 fs.Position = pkgPosition
                 fs.Read(cb, 0, cb.Length)
                 Try
-                    c.Import(cb)
+                    c = New X509Certificate(cb)
                     dsmDefCerts.Add(c)
                     pkgPosition = pkgPosition + c.GetRawCertData.Length
                 Catch x As Exception
