@@ -5,12 +5,6 @@ Namespace OsBuilder.Tests
         ' Самоподписанный сертификат "CN=Test OEM" в DER, 387 байт (нечётная длина сдвигает имена на байт выравнивания)
         Private Const CertDer As String = "MIIBfzCCASmgAwIBAgIUC0pe5R/TQPdCQ5yzHKDHFCxNK8MwDQYJKoZIhvcNAQELBQAwEzERMA8GA1UEAwwIVGVzdCBPRU0wIBcNMjYxMjE0MjEzNDEzWhgPMjEyNjExMjAyMTM0MTNaMBMxETAPBgNVBAMMCFRlc3QgT0VNMFwwDQYJKoZIhvcNAQEBBQADSwAwSAJBAM/tFaE/UAu01SUleE4VawnAstCL05nugmF8p3Ou8RD36CoRk5VhfFurCoTzI1d9ZRNf6I/WOcqLuDy/8PNhy8ECAwEAAaNTMFEwHQYDVR0OBBYEFMFud+dZF71dMMC/vSOfbFg7T5MlMB8GA1UdIwQYMBaAFMFud+dZF71dMMC/vSOfbFg7T5MlMA8GA1UdEwEB/wQFMAMBAf8wDQYJKoZIhvcNAQELBQADQQCxfuMxNdEvEyOipIt7FiObqb02uzlO68cAAsn9drlWFmFZ4JO3ipMTw2rzuh1aYSgdERUobgyhtL3IGh931pML"
 
-        Private Shared Function NewFolder() As String
-            Dim dir As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"))
-            Directory.CreateDirectory(dir)
-            Return dir
-        End Function
-
         ' Манифест с файлами, зависимостью, shadow и сертификатом, записанный в dir
         Private Shared Function WriteSample(ByVal dir As String) As Global.OsBuilder.DeviceManifest
             Dim m As New Global.OsBuilder.DeviceManifest("Pkg")
@@ -31,7 +25,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub WriteThenReadGivesSameManifest()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             Dim m = WriteSample(dir)
             Dim back = Global.OsBuilder.DeviceManifest.Read(m.FileName)
 
@@ -59,7 +53,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub TruncatedManifestIsDamaged()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             Dim m = WriteSample(dir)
             Dim bytes = File.ReadAllBytes(m.FileName)
             File.WriteAllBytes(m.FileName, bytes.Take(bytes.Length - 10).ToArray())
@@ -70,7 +64,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub UnreadableCertificateMarksCertDamaged()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             Dim m = WriteSample(dir)
             Dim bytes = File.ReadAllBytes(m.FileName)
             Array.Clear(bytes, CInt(m.Header.dwCERTDataOffset), 16)
@@ -82,7 +76,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub ManifestWithLastCertificateDeletedReadsBack()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             Dim m = WriteSample(dir)
             m.DeleteCertificate(m.Certificates(0))
             m.Write(dir)
@@ -91,7 +85,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub CertificateAddedFromCerFile()
-            Dim cer As String = Path.Combine(NewFolder(), "oem.cer")
+            Dim cer As String = Path.Combine(SampleKitchen.NewFolder(), "oem.cer")
             File.WriteAllBytes(cer, Convert.FromBase64String(CertDer))
             Dim m As New Global.OsBuilder.DeviceManifest("Pkg")
             m.AddCertificateFromFile(cer)
@@ -100,7 +94,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub PackageFolderWithOptionXml()
-            Dim root As String = NewFolder()
+            Dim root As String = SampleKitchen.NewFolder()
             Dim pkgDir As String = Path.Combine(root, "SYS", "Pkg")
             Directory.CreateDirectory(pkgDir)
             Dim m = WriteSample(pkgDir)

@@ -1,14 +1,8 @@
 Namespace OsBuilder.Tests
     Public Class ImageInfoTests
-        Private Shared Function NewFolder() As String
-            Dim dir As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"))
-            Directory.CreateDirectory(dir)
-            Return dir
-        End Function
-
         <Fact>
         Public Sub RomImageInfoKeepsBothLayouts()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             Dim rom As New Global.OsBuilder._ROMClass
             rom.Slot0DllBase = &H1000000UI
             rom.Slot1DllBase = &H2000000UI
@@ -34,7 +28,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub VmImageInfoKeepsBothLayouts()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             Dim vm As New Global.OsBuilder._VMClass
             vm.Slot0 = &H1000000UI : vm.Slot60 = &H7A200000UI : vm.RamEnd = &H83000000UI
             vm.Write(dir)
@@ -51,7 +45,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub RomImageInfoOfAnotherSizeIsRefused()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             File.WriteAllBytes(Path.Combine(dir, "imageinfo.bin"), New Byte(31) {})
             Assert.Throws(Of Exception)(Function() Global.OsBuilder._ROMClass.Read(dir))
         End Sub

@@ -2,12 +2,6 @@ Imports OsBuilder
 
 Namespace OsBuilder.Tests
     Public Class MainWindowTests
-        Private Shared Function NewFolder() As String
-            Dim dir As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"))
-            Directory.CreateDirectory(dir)
-            Return dir
-        End Function
-
         Private Shared Function NewPackage(dir As String, ParamArray files() As String) As DevicePackage
             Dim pkg As New DevicePackage With {.GuidPackage = Guid.NewGuid(), .FullPath = Path.Combine(dir, Guid.NewGuid().ToString("N"))}
             Directory.CreateDirectory(pkg.FullPath)
@@ -19,7 +13,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub InitflashfilesPreviewPutsTheDatFirstAndTheTxtsInListOrder()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             Dim a As DevicePackage = NewPackage(dir, "initflashfiles.txt")
             Dim b As DevicePackage = NewPackage(dir, "initflashfiles.dat", "initflashfiles.txt")
             Dim notSelected As DevicePackage = NewPackage(dir, "initflashfiles.txt")
@@ -32,7 +26,7 @@ Namespace OsBuilder.Tests
         <Fact>
         Public Sub TimeBombAutoSearchReplacesTheYearAndThenFindsNone()
             ' BL, then MOV R5, #2000 across the border of FindSignature's 1024-byte blocks.
-            Dim s000 As String = Path.Combine(NewFolder(), "S000")
+            Dim s000 As String = Path.Combine(SampleKitchen.NewFolder(), "S000")
             Dim data(2047) As Byte
             Array.Copy(New Byte() {&HEB, &H7D, &H5E, &HA0, &HE3}, 0, data, 1021, 5)
             File.WriteAllBytes(s000, data)
@@ -45,7 +39,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub TimeBombSignatureModeReplacesEachFindOfTheSettingsPairs()
-            Dim s000 As String = Path.Combine(NewFolder(), "S000")
+            Dim s000 As String = Path.Combine(SampleKitchen.NewFolder(), "S000")
             File.WriteAllBytes(s000, New Byte() {1, 2, 0, 1, 2})
             Settings.OsBuilder.TimeBombAutoSearch = False
             Settings.OsBuilder.TimeBomb = New ArrayList From {"0102;0A0B"}

@@ -5,15 +5,9 @@ Imports Res = OsBuilder.My.Resources.Resources
 Namespace OsBuilder.Tests
     ' The round trips the program relies on through the tools it writes out of My.Resources.
     Public Class OutsideToolsTests
-        Private Shared Function NewFolder() As String
-            Dim dir As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"))
-            Directory.CreateDirectory(dir)
-            Return dir
-        End Function
-
         <Fact>
         Public Sub HvToRguReadsTheHiveRgucompBuilt()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             Dim rgu As String() = {"[HKEY_LOCAL_MACHINE\Init]", """Launch10""=""shell.exe""", """Depend10""=hex:14,00", """Flags""=dword:00000010", ""}
             File.WriteAllLines(Path.Combine(dir, "boot.rgu"), {"REGEDIT4", ""}.Concat(rgu), Text.Encoding.Unicode)
             ExtractResource(Res.rgucomp_u, "rgucomp.exe", dir)
@@ -26,7 +20,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub ImgfsToDumpGivesBackTheFilesImgfsWasBuiltFrom()
-            Dim dir As String = NewFolder(), tools As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder(), tools As String = SampleKitchen.NewFolder()
             Dim hdr(63) As Byte
             Sign_IMGFS.CopyTo(hdr, 0)
             BitConverter.GetBytes(4096UI).CopyTo(hdr, 36)
@@ -53,7 +47,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub ExtractXipUndoesXipCompress()
-            Dim dir As String = NewFolder(), tools As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder(), tools As String = SampleKitchen.NewFolder()
             Dim xip As Byte() = Enumerable.Range(0, 20000).Select(Function(i) CByte((i * 31) Mod 251)).ToArray
             File.WriteAllBytes(Path.Combine(dir, "xip_new.bin"), xip)
             Dim srpxHdr As Byte() = Enumerable.Range(1, 48).Select(Function(i) CByte(i)).ToArray

@@ -2,15 +2,9 @@ Imports OsBuilder
 
 Namespace OsBuilder.Tests
     Public Class SettingsTests
-        Private Shared Function NewFolder() As String
-            Dim dir As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"))
-            Directory.CreateDirectory(dir)
-            Return dir
-        End Function
-
         <Fact>
         Public Sub WriteThenReadGivesTheSameSettings()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             Dim s As New SettingsIniClass
             s.OsBuilder.UseXipType = 2
             s.OsBuilder.CmdFile = """/opt/my tools/build.cmd"""
@@ -39,7 +33,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub MissingKeysTakeTheirDefaults()
-            Dim dir As String = NewFolder()
+            Dim dir As String = SampleKitchen.NewFolder()
             Dim ini As String = Path.Combine(dir, "OSBuilder.ini")
             File.WriteAllLines(ini, {"[OSBuilder]", "RomFileName = 'rom.nb0'", "AllToOneName=""All"""})
             Assert.Equal("0", ReadIni(ini, "OSBuilder", "Missing", "int"))
