@@ -5,6 +5,8 @@ Namespace OsBuilder.Tests
     ''' </summary>
     Public Class SampleKitchen
         Private Const PhysFirst As UInteger = &H80000000UI
+        ' RAM - с первой границы 4 Кб за physLast, как её ставит frm_portXip
+        Private Const RAMStart As UInteger = PhysFirst + &H5000UI
 
         Public Shared ReadOnly GuidOemDrivers As New Guid("11111111-0000-0000-0000-000000000001")
         Public Shared ReadOnly GuidOemApps As New Guid("11111111-0000-0000-0000-000000000002")
@@ -65,7 +67,8 @@ Namespace OsBuilder.Tests
         ''' <summary>
         ''' XIP в раскладке frm_portXip: заголовок раздела, ROMHDR, TOC модулей и файлов, e32/o32,
         ''' данные секций, запись копирования и имена. nk.exe - секция 0 (sec0, данные в RAM с
-        ''' записью копирования) и BSS; ossvcs.dll - библиотека слота 1 (03FF0000); файл - манифест
+        ''' записью копирования) и BSS в RAM за physLast; ossvcs.dll - библиотека слота 1 (03FF0000),
+        ''' pm.dll - слота 0 (01F40000); файл - манифест
         ''' с этими модулями. dllFirst и pExtensions - как их пишет frm_portXip.
         ''' </summary>
         Public Shared Function WriteXip(ByVal dir As String, ByVal sec0 As Byte()) As String
@@ -76,8 +79,8 @@ Namespace OsBuilder.Tests
                 iw.Write(CUShort(2)) : iw.Write(CUShort(0)) : iw.Write(0UI) : iw.Write(&H80100000UI)
                 iw.Write(CUShort(5)) : iw.Write(CUShort(2))
                 iw.Write(New Byte(111 - 16) {})
-                For Each v As UInteger In {&H200UI, &H1000UI, CUInt(sec0.Length), PhysFirst + &H2000UI, &H81000000UI, &HC0000040UI,
-                                           &H1000UI, &H2000UI, 0UI, 0UI, &H81001000UI, &HC0000080UI}
+                For Each v As UInteger In {&H200UI, &H1000UI, CUInt(sec0.Length), PhysFirst + &H2000UI, RAMStart, &HC0000040UI,
+                                           &H1000UI, &H2000UI, 0UI, 0UI, RAMStart + &H1000UI, &HC0000080UI}
                     iw.Write(v)
                 Next
             End Using
@@ -89,12 +92,17 @@ Namespace OsBuilder.Tests
             s1.Rebase(&H3FF0000UI, &H3FF0000UI)
             s1.o32_rom(0).o32_dataptr = PhysFirst + &H4000UI : s1.o32_rom(1).o32_dataptr = PhysFirst + &H4200UI
             s1.Write()
+            ' Библиотека слота 0 на 01F40000: над dllFirst Lo (01F00000) с зазором 40000, как у frm_portXip
+            Dim s0 = Global.OsBuilder.PEmoduleImage.Read(NewModule(dir, "pm.dll"), True)
+            s0.Rebase(&H1F40000UI, &H1F40000UI)
+            s0.o32_rom(0).o32_dataptr = PhysFirst + &H4400UI : s0.o32_rom(1).o32_dataptr = PhysFirst + &H4600UI
+            s0.Write()
 
             Dim m As New Global.OsBuilder.DeviceManifest("Pkg")
             m.GuidPackage = Guid.NewGuid()
             m.Version = New Global.OsBuilder.VersionInfo(5, 2, 1, 21234)
             m.AddFile("a.txt", &H10000000UI, 0UI, 12UI)
-            m.AddModule(nkDir) : m.AddModule(s1.mPath)
+            m.AddModule(nkDir) : m.AddModule(s1.mPath) : m.AddModule(s0.mPath)
             m.Write(dir)
 
             Dim phdr(4095) As Byte
@@ -108,10 +116,10 @@ Namespace OsBuilder.Tests
 
             Dim hdr As New Global.OsBuilder.RomHeaderClass
             hdr.physFirst = PhysFirst : hdr.physLast = PhysFirst + &H5000UI
-            hdr.RAMStart = &H81000000UI : hdr.RAMFree = &H81002000UI : hdr.RAMEnd = &H82000000UI
+            hdr.RAMStart = RAMStart : hdr.RAMFree = RAMStart + &H2000UI : hdr.RAMEnd = &H82000000UI
             hdr.dllFirst = &H1F00200UI : hdr.dllLast = &H2000000UI
             hdr.CPUType = Global.OsBuilder.ProcessorIdEnum.ARMV4I : hdr.pExtensions = PhysFirst + &H200UI
-            hdr.modules = 2 : hdr.files = 1 : hdr.CopyEntries = 1 : hdr.CopyOffset = PhysFirst + &H1200UI
+            hdr.modules = 3 : hdr.files = 1 : hdr.CopyEntries = 1 : hdr.CopyOffset = PhysFirst + &H1200UI
 
             Dim o32 = pkg.o32_rom(0)
             Dim mEntry As New Global.OsBuilder.ModuleEntryClass
@@ -121,6 +129,9 @@ Namespace OsBuilder.Tests
             Dim s1Entry As New Global.OsBuilder.ModuleEntryClass
             s1Entry.ModuleName = "ossvcs.dll" : s1Entry.E32Offset = PhysFirst + &H1500UI : s1Entry.O32Offset = PhysFirst + &H1570UI
             s1Entry.NameOffset = PhysFirst + &H1420UI : s1Entry.LoadOffset = s1.o32_rom(0).o32_dataptr
+            Dim s0Entry As New Global.OsBuilder.ModuleEntryClass
+            s0Entry.ModuleName = "pm.dll" : s0Entry.E32Offset = PhysFirst + &H1600UI : s0Entry.O32Offset = PhysFirst + &H1670UI
+            s0Entry.NameOffset = PhysFirst + &H1410UI : s0Entry.LoadOffset = s0.o32_rom(0).o32_dataptr
 
             Dim fEntry As New Global.OsBuilder.FileEntryClass(New FileInfo(m.FileName))
             fEntry.LoadOffset = PhysFirst + &H3000UI : fEntry.FileNameOffset = PhysFirst + &H1440UI
@@ -132,8 +143,9 @@ Namespace OsBuilder.Tests
                 bw.BaseStream.Position = partHDR.RomHdrOffset : hdr.Write(bw)
                 mEntry.Write(bw)
                 s1Entry.Write(bw)
+                s0Entry.Write(bw)
                 fEntry.Write(bw)
-                For Each e In {New With {.Entry = mEntry, .Image = pkg}, New With {.Entry = s1Entry, .Image = s1}}
+                For Each e In {New With {.Entry = mEntry, .Image = pkg}, New With {.Entry = s1Entry, .Image = s1}, New With {.Entry = s0Entry, .Image = s0}}
                     bw.BaseStream.Position = e.Entry.E32Offset - PhysFirst : e.Image.e32_rom.Write(bw)
                     For j As Integer = 0 To e.Image.e32_rom.e32_objcnt - 1
                         bw.BaseStream.Position = e.Entry.O32Offset - PhysFirst + j * 24 : e.Image.o32_rom(j).Write(bw)
@@ -228,20 +240,31 @@ Namespace OsBuilder.Tests
                 Next
             End Using
 
-            ' ROM: XIP с boot.rgu, xip.bin и шаблон с разделами XIP и IMGFS
+            ' ROM: XIP с boot.rgu, xip.bin и шаблон с разделами XIP, IMGFS и FAT
             Dim rom As String = Path.Combine(root, "ROM")
             Directory.CreateDirectory(Path.Combine(rom, "XIP"))
             File.WriteAllText(Path.Combine(rom, "XIP", "boot.rgu"), Rgu("init"), Text.Encoding.Unicode)
-            Dim xip As String = WriteXip(work, New Byte(&HFF) {})
+            ' Секция 0 nk.exe устройства PXA270: заголовок nk (ROM, пользовательская область - всего 64 Мб),
+            ' частота CPU 416 и её текст, пул страниц 16 Мб и дата сборки ядра
+            Dim nk As New MemoryStream(New Byte(&HFF) {})
+            Using w As New BinaryWriter(nk)
+                w.Seek(8, SeekOrigin.Begin) : w.Write(2UI) : w.Write(&H100000UI) : w.Write(&H3F00000UI)
+                w.Seek(&H40, SeekOrigin.Begin)
+                w.Write(Global.OsBuilder.mdl_CommonFunctions.Sign_PxaCPUSpeed) : w.Write(&H13A00E2103800E21L) : w.Write(Text.Encoding.Unicode.GetBytes("416Mhz"))
+                w.Write(Global.OsBuilder.mdl_CommonFunctions.Sign_PP64) : w.Write(&H1000000UI)
+                w.Write(Global.OsBuilder.mdl_CommonFunctions.Sign_KernelBuiltOn) : w.Write(Text.Encoding.Unicode.GetBytes("2008/5/1"))
+            End Using
+            Dim xip As String = WriteXip(work, nk.ToArray)
             File.Copy(xip, Path.Combine(rom, "xip.bin"))
             Dim imgfs(&H1FFF) As Byte
             Global.OsBuilder.mdl_CommonFunctions.Sign_IMGFS.CopyTo(imgfs, 0)
             ' размер блока в заголовке IMGFS (смещение 36), по нему BuildImgfsFromDump выравнивает образ
             BitConverter.GetBytes(&H1000UI).CopyTo(imgfs, 36)
             File.WriteAllBytes(Path.Combine(work, "imgfs.bin"), imgfs)
-            Dim tpl As New Global.OsBuilder.RomClass(512, 64)
+            Dim tpl As New Global.OsBuilder.RomClass(512, 64, 3)
             tpl.partAdd(35, xip)
             tpl.partAdd(37, Path.Combine(work, "imgfs.bin"))
+            tpl.partAdd(4, "", 8)
             tpl.WriteRomFile(Path.Combine(rom, "ROM.tpl"))
 
             Directory.Delete(Path.Combine(root, "Temp"), True)

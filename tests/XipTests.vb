@@ -15,6 +15,7 @@ Namespace OsBuilder.Tests
             Assert.Equal("nk.exe", xip.CopyEntries(0).ModuleName)
             Assert.Equal(&H2000UI, xip.nkSection0Start)
             Assert.Equal(&H3FF0000UI, xip.Slot1Bound)
+            Assert.Equal(&H1F40000UI, xip.Slot0Bound)
             Assert.Contains(Path.GetFileNameWithoutExtension(dsmName) & ".dsm  Pkg", xip.ToText)
         End Sub
 
