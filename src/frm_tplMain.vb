@@ -617,7 +617,6 @@ WITHOUT_PP4:
                 bwr.BaseStream.Position = RomFile.Length - 4
                 bwr.Write(crc)
                 bwr.Flush()
-                bwr.Close()
 
                 txtlog.AppendText("Ok." & vbCrLf)
             End If

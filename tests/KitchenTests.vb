@@ -50,5 +50,29 @@ Namespace OsBuilder.Tests
             Assert.Equal(before, TreeText(Ctl(f, "PkgTreeView").Nodes))
             f.Dispose()
         End Sub
+
+        <Fact>
+        Public Sub BuildOfSampleKitchenGivesNb0WithHivesAndSofInDump()
+            Dim root As String = SampleKitchen.Write(SampleKitchen.NewFolder())
+            Dim f = OpenKitchen(root)
+            ' Встроенная сборка ROM; окна переадресации, объединения и ROM закрываются сами
+            With Global.OsBuilder.mdl_SettingsINI.Settings.OsBuilder
+                .RomBuilderUseBuiltin = True : .RomFat32Action = 1
+                .TimerRebase = 0 : .TimerMergePkg = 0 : .TimerRomStart = 0 : .TimerRomEnd = 0
+            End With
+            Ctl(f, "btnPkgTreeBuild").PerformClick()
+            Dim log As String = Ctl(f, "txtLog").Text
+            f.Dispose()
+            Global.OsBuilder.mdl_SettingsINI.Settings.OsBuilder.Init()
+
+            Dim temp As String = Path.Combine(root, "Temp")
+            For Each name As String In {"default.hv", "user.hv", "packages.sof"}
+                Assert.True(File.Exists(Path.Combine(temp, "Dump", name)), name & vbNewLine & log)
+            Next
+            Dim nb0 As String = Directory.GetFiles(temp, "*.nb0").Single()
+            Dim rom = Global.OsBuilder.RomClass.Read(nb0)
+            Assert.Equal(3, rom.partCount)
+            Assert.True(rom.partValid(1) And rom.partValid(2) And rom.partValid(3))
+        End Sub
     End Class
 End Namespace
