@@ -7,8 +7,7 @@ Namespace OsBuilder.Tests
             Dim dump As String = Path.Combine(Path.GetTempPath(), "osb_" & Guid.NewGuid().ToString("N"), "Dump")
             Dim vmDir As String = Path.Combine(dump, ".VM")
             Dim romDir As String = Path.Combine(dump, ".ROM")
-            Dim modDir As String = Path.Combine(dump, "test.dll")
-            Directory.CreateDirectory(vmDir) : Directory.CreateDirectory(romDir) : Directory.CreateDirectory(modDir)
+            Directory.CreateDirectory(vmDir) : Directory.CreateDirectory(romDir)
 
             Dim vm As New Global.OsBuilder._VMClass
             vm.Slot0 = &H1F00000UI : vm.Slot1 = &H2020000UI : vm.Slot60 = &H7A000000UI : vm.RamEnd = &H83000000UI
@@ -20,28 +19,9 @@ Namespace OsBuilder.Tests
             rom(1) = &H1F00000UI : rom.RomHi(1) = &H2000000UI
             rom.Write(romDir)
 
-            Using bw As New BinaryWriter(File.Create(Path.Combine(modDir, "imageinfo.bin")))
-                bw.Write(CUShort(2)) : bw.Write(CUShort(&H2102))
-                For Each v As UInteger In {&H1234UI, &H3F00000UI}
-                    bw.Write(v)
-                Next
-                bw.Write(CUShort(5)) : bw.Write(CUShort(2))
-                For Each v As UInteger In {&H10000UI, &H3000UI, &H300UI, &H40UI, &H4A000000UI}
-                    bw.Write(v)
-                Next
-                For i As UInteger = 0 To 8
-                    bw.Write(If(i = 5, &H2000UI, &H100UI + i)) : bw.Write(If(i = 5, &HCUI, &H10UI + i))
-                Next
-                bw.Write(CUShort(9)) : bw.Write(CUShort(0))
-                For Each v As UInteger In {&H1000UI, &H1000UI, &H200UI, 0UI, &H3F01000UI, &H60000020UI,
-                                           &HCUI, &H2000UI, &H10UI, 0UI, &H3F02000UI, &H42000040UI}
-                    bw.Write(v)
-                Next
-            End Using
-            Dim s0(&H1FF) As Byte
-            BitConverter.GetBytes(&H3F01100UI).CopyTo(s0, &H10)
-            File.WriteAllBytes(Path.Combine(modDir, "S000"), s0)
-            File.WriteAllBytes(Path.Combine(modDir, "S001"), New Byte() {0, 0, 3, 0, &H70, &H80, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0})
+            Dim img = Global.OsBuilder.PEmoduleImage.Read(SampleKitchen.NewModule(dump), True)
+            img.Rebase(&H3F00000UI, &H3F00000UI)
+            img.Write()
 
             Dim m As New Global.OsBuilder.DeviceManifest("Pkg")
             m.GuidPackage = Guid.NewGuid()
