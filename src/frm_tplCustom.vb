@@ -166,6 +166,7 @@ Public Class frm_tplCustom
             If XIP1.pp064IsDisabled Then
                 chkDisablePP.Checked = True
             Else
+                chkDisablePP.Checked = False
                 ' NumericUpDown throws when assigned a value above its Maximum, so the size is
                 ' capped at 64 MB to match udPagePoolStd. Example: 67,108,864 bytes \ 1024 \ 1024
                 ' = 64.
