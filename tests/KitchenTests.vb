@@ -8,7 +8,7 @@ Namespace OsBuilder.Tests
     ''' Главное окно на образцовой кухне: при показе оно открывает текущую папку как корневую.
     ''' </summary>
     Public Class KitchenTests
-        Private Shared Function OpenKitchen(ByVal root As String) As Global.OsBuilder.frm_osBuilder
+        Friend Shared Function OpenKitchen(ByVal root As String) As Global.OsBuilder.frm_osBuilder
             Directory.SetCurrentDirectory(root)
             Dim f As New Global.OsBuilder.frm_osBuilder
             f.Show()

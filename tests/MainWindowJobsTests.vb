@@ -7,14 +7,6 @@ Namespace OsBuilder.Tests
     Public Class MainWindowJobsTests
         Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
-        Private Shared Function OpenKitchen(ByVal root As String) As Global.OsBuilder.frm_osBuilder
-            Directory.SetCurrentDirectory(root)
-            Dim f As New Global.OsBuilder.frm_osBuilder
-            f.Show()
-            Application.DoEvents()
-            Return f
-        End Function
-
         Private Shared Function Ctl(ByVal f As Form, ByVal name As String) As Object
             Return f.GetType().GetProperty(name, Flags).GetValue(f)
         End Function
@@ -26,7 +18,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub LanguageChangeStrikesOutTheOtherLanguage()
-            Dim f = OpenKitchen(SampleKitchen.Write(SampleKitchen.NewFolder()))
+            Dim f = KitchenTests.OpenKitchen(SampleKitchen.Write(SampleKitchen.NewFolder()))
             Assert.True(Struck(f, "BASE_LANG_0419"))
             Ctl(f, "btnPkgTreeLang").SelectedIndex = 1
             Assert.True(Struck(f, "BASE_LANG_0409"))
@@ -36,7 +28,7 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub OpeningFolderOrConfigurationDropsPreviousValues()
-            Dim f = OpenKitchen(SampleKitchen.Write(SampleKitchen.NewFolder()))
+            Dim f = KitchenTests.OpenKitchen(SampleKitchen.Write(SampleKitchen.NewFolder()))
             ' Конфигурация без списка RECMOD, прочитанная после добавления модуля в список, очищает его
             Dim cfg As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".xml")
             f.GetType().GetMethod("WriteConfig", Flags).Invoke(f, {cfg, ""})
