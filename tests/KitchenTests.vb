@@ -17,7 +17,7 @@ Namespace OsBuilder.Tests
         End Function
 
         ' Элементы окна объявлены в дизайнере как Private WithEvents
-        Private Shared Function Ctl(ByVal f As Form, ByVal name As String) As Object
+        Friend Shared Function Ctl(ByVal f As Form, ByVal name As String) As Object
             Return f.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
         End Function
 

@@ -7,12 +7,8 @@ Namespace OsBuilder.Tests
     Public Class MainWindowJobsTests
         Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
-        Private Shared Function Ctl(ByVal f As Form, ByVal name As String) As Object
-            Return f.GetType().GetProperty(name, Flags).GetValue(f)
-        End Function
-
         Private Shared Function Struck(ByVal f As Form, ByVal pkg As String) As Boolean
-            Dim n As TreeNode = CType(Ctl(f, "PkgDefaultTreeView"), TreeView).Nodes.Cast(Of TreeNode).First(Function(x) x.Text.EndsWith(pkg))
+            Dim n As TreeNode = CType(KitchenTests.Ctl(f, "PkgDefaultTreeView"), TreeView).Nodes.Cast(Of TreeNode).First(Function(x) x.Text.EndsWith(pkg))
             Return n.NodeFont IsNot Nothing AndAlso n.NodeFont.Strikeout
         End Function
 
@@ -20,7 +16,7 @@ Namespace OsBuilder.Tests
         Public Sub LanguageChangeStrikesOutTheOtherLanguage()
             Dim f = KitchenTests.OpenKitchen(SampleKitchen.Write(SampleKitchen.NewFolder()))
             Assert.True(Struck(f, "BASE_LANG_0419"))
-            Ctl(f, "btnPkgTreeLang").SelectedIndex = 1
+            KitchenTests.Ctl(f, "btnPkgTreeLang").SelectedIndex = 1
             Assert.True(Struck(f, "BASE_LANG_0409"))
             Assert.False(Struck(f, "BASE_LANG_0419"))
             f.Dispose()
@@ -41,8 +37,8 @@ Namespace OsBuilder.Tests
             File.Delete(Path.Combine(other, "ROM", "XIP", "boot.rgu"))
             Directory.Delete(Path.Combine(other, "SYS", "PhoneRedist", "ril.dll"), True)
             f.GetType().GetMethod("OpenRootFolder", Flags).Invoke(f, {other, "", ""})
-            Assert.Contains("Не найден файл boot.rgu", Ctl(f, "txtLog").Text)
-            Assert.Equal("", Ctl(f, "lblDefPkgTreeCEVersion").Text)
+            Assert.Contains("Не найден файл boot.rgu", KitchenTests.Ctl(f, "txtLog").Text)
+            Assert.Equal("", KitchenTests.Ctl(f, "lblDefPkgTreeCEVersion").Text)
             f.Dispose()
         End Sub
     End Class
