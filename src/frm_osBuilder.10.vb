@@ -89,7 +89,7 @@ Partial Public Class frm_osBuilder
         ' The certificate is checked before Temp is wiped, so a missing file costs nothing. It is
         ' checked again at 299, where the path is kept for manifest creation.
         If Settings.DsmBuild.AddOEMCert Then
-            strPkgFileFirstNang = Path.Combine(oemPath, "oem.cer")
+            strPkgFileFirstNang = Path.Combine(oemPath, "OEM.cer")
             If Not File.Exists(strPkgFileFirstNang) Then
                 strPkgFirstNang = "Не найден файл сертификата " & GetRelPath(strPkgFileFirstNang)
                 txtLog.AppendText(strPkgFirstNang & vbNewLine)
@@ -334,7 +334,7 @@ Partial Public Class frm_osBuilder
         'Проверяем наличие необходимых файлов для сборки
         strPackagesCIF = ""
         If Settings.DsmBuild.AddOEMCert Then
-            strPackagesCIF = Path.Combine(oemPath, "oem.cer")
+            strPackagesCIF = Path.Combine(oemPath, "OEM.cer")
             If Not File.Exists(strPackagesCIF) Then
                 strPkgFirstNang = "Не найден файл сертификата " & GetRelPath(strPackagesCIF)
                 txtLog.AppendText(strPkgFirstNang & vbNewLine)

@@ -98,6 +98,9 @@ Partial Public Class frm_osBuilder
                     btnPkgTreeBuildNumber.Items.Add(folder)
                 End If
             Next
+            ' Removing the entries dropped a selected build, so the build in use is selected again.
+            buildIndex = Math.Max(btnPkgTreeBuildNumber.Items.IndexOf("Build - " & UseBuild), 0)
+            btnPkgTreeBuildNumber.SelectedIndex = buildIndex
 
             If UseBuild <> "" Then
                 ' UseBuild is the suffix only, e.g. "21109" selects RootPath\SYS_21109.

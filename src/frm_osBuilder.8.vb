@@ -347,8 +347,10 @@ Partial Public Class frm_osBuilder
             Dim boolRecmodsExeptAll As Boolean = Settings.OsBuilder.NodesRecmodAll
 
             cntPkgTree_Initflashfiles.Visible = False
+            cntPkgTree_InitflashfilesCreate.Visible = False
             cntPkgTree_Provxml.Visible = False
             cntPkgTree_Registry.Visible = False
+            cntPkgTree_RegistryCreate.Visible = False
 
 
             If blnPackage Then
@@ -505,6 +507,7 @@ Partial Public Class frm_osBuilder
         newGroupNode.Expand()
 
         tNodeSource.Remove()
+        ConfigChanged = True
     End Sub
 
     Private Sub cntDefPkgTree_Registry_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cntDefPkgTree_Registry.Click

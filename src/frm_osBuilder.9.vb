@@ -416,8 +416,10 @@ NoModulesFound:
             If dlgFileSave.ShowDialog = DialogResult.Cancel Then Exit Sub
             fN = dlgFileSave.FileName
         End If
-        ' Any existing file is removed before the log is written as UTF-16.
+        ' Any existing file is removed before the log is written as UTF-16, and a missing folder
+        ' (Temp of a kitchen not yet built) is made.
         If File.Exists(fN) Then RemoveFile(fN)
+        Directory.CreateDirectory(Path.GetDirectoryName(fN))
         File.WriteAllText(fN, txtLog.Text, System.Text.Encoding.Unicode)
     End Sub
 

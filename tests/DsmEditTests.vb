@@ -13,5 +13,17 @@ Namespace OsBuilder.Tests
                 Assert.Equal(1UI, f.dmData.Flags)
             End Using
         End Sub
+
+        ' Манифест образцовой кухни проходит проверку полей перед сохранением: тип процессора известен
+        <Fact>
+        Public Sub SampleKitchenManifestPassesSaveCheck()
+            Dim pkg As String = Path.Combine(SampleKitchen.Write(SampleKitchen.NewFolder()), "OEM", "OEM_Apps")
+            Using f As New Global.OsBuilder.frm_dsmEdit()
+                f.OpenDsm(Directory.GetFiles(pkg, "*.dsm")(0))
+                Dim ok As Boolean
+                Assert.Empty(KitchenTests.Answering(Windows.Forms.DialogResult.OK, Sub() ok = f.GetType().GetMethod("CheckFields", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)))
+                Assert.True(ok)
+            End Using
+        End Sub
     End Class
 End Namespace

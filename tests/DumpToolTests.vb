@@ -16,7 +16,7 @@ Namespace OsBuilder.Tests
 
         ''' <summary>
         ''' Плоский дамп из пакетов кухни: файлы, папки модулей и манифесты рядом, packages.sof из Metadata;
-        ''' пакеты из SYS подписаны сертификатом Microsoft, OEM_Drivers - сертификатом OEM\oem.cer.
+        ''' пакеты из SYS подписаны сертификатом Microsoft, OEM_Drivers - сертификатом OEM\OEM.cer.
         ''' </summary>
         Friend Shared Function WriteFlatDump(ByVal kitchen As String) As String
             Dim dump As String = Path.Combine(kitchen, "dump")
@@ -31,7 +31,7 @@ Namespace OsBuilder.Tests
                 Next
                 Dim m = Global.OsBuilder.DeviceManifest.Read(dsmFile)
                 If pkgDir.StartsWith(Path.Combine(kitchen, "SYS")) Then m.AddCertificate(New X509Certificate(Convert.FromBase64String(MsCer)))
-                If m.Name = "OEM_Drivers" Then m.AddCertificate(New X509Certificate(Path.Combine(kitchen, "OEM", "oem.cer")))
+                If m.Name = "OEM_Drivers" Then m.AddCertificate(New X509Certificate(Path.Combine(kitchen, "OEM", "OEM.cer")))
                 m.Write(dump)
             Next
             Return dump

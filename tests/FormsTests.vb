@@ -43,6 +43,15 @@ Namespace OsBuilder.Tests
         Public Sub FormOpens(formType As Type)
             Using f As Form = CType(Activator.CreateInstance(formType, True), Form)
                 Assert.NotNull(f)
+                ' Заглушки списков изображений пусты: каждая точка прозрачна или белая, как окно
+                For Each fi In formType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(ImageList))
+                    For Each img As Drawing.Bitmap In CType(fi.GetValue(f), ImageList).Images
+                        For i As Integer = 0 To img.Width * img.Height - 1
+                            Dim c As Drawing.Color = img.GetPixel(i Mod img.Width, i \ img.Width)
+                            Assert.True(c.A = 0 OrElse c.ToArgb = Drawing.Color.White.ToArgb, fi.Name)
+                        Next
+                    Next
+                Next
             End Using
         End Sub
 

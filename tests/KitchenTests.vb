@@ -21,6 +21,20 @@ Namespace OsBuilder.Tests
             Return f.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
         End Function
 
+        ' Пока идёт действие, каждое окно MessageBox закрывается с ответом answer; возвращает их заголовки
+        Friend Shared Function Answering(ByVal answer As DialogResult, ByVal action As Action) As List(Of String)
+            Dim seen As New List(Of String)
+            Using t As New Timer With {.Interval = 100}
+                AddHandler t.Tick, Sub()
+                                       For Each o As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+                                           seen.Add(o.Text) : o.DialogResult = answer
+                                       Next
+                                   End Sub
+                t.Start() : action() : t.Stop()
+            End Using
+            Return seen
+        End Function
+
         Private Shared Function TreeText(ByVal nodes As TreeNodeCollection) As String
             Dim s As String = ""
             For Each n As TreeNode In nodes
@@ -60,7 +74,7 @@ Namespace OsBuilder.Tests
                 .RomBuilderUseBuiltin = True : .RomFat32Action = 1
                 .TimerRebase = 0 : .TimerMergePkg = 0 : .TimerRomStart = 0 : .TimerRomEnd = 0
             End With
-            Ctl(f, "btnPkgTreeBuild").PerformClick()
+            Assert.Empty(Answering(DialogResult.OK, Sub() Ctl(f, "btnPkgTreeBuild").PerformClick()))
             Dim log As String = Ctl(f, "txtLog").Text
             f.Dispose()
             Global.OsBuilder.mdl_SettingsINI.Settings.OsBuilder.Init()

@@ -41,5 +41,65 @@ Namespace OsBuilder.Tests
             Assert.Equal("", KitchenTests.Ctl(f, "lblDefPkgTreeCEVersion").Text)
             f.Dispose()
         End Sub
+
+        <Fact>
+        Public Sub GroupNodeMenuHidesCreateItemsOfPreviousPackage()
+            Dim f = KitchenTests.OpenKitchen(SampleKitchen.Write(SampleKitchen.NewFolder()))
+            Dim tree As TreeView = KitchenTests.Ctl(f, "PkgTreeView")
+            Dim items = {KitchenTests.Ctl(f, "cntPkgTree_InitflashfilesCreate"), KitchenTests.Ctl(f, "cntPkgTree_RegistryCreate")}
+            Dim rightClick = Sub(n As TreeNode) f.GetType().GetMethod("PkgTreeView_NodeMouseClick", Flags).Invoke(f, {tree, New TreeNodeMouseClickEventArgs(n, MouseButtons.Right, 1, 0, 0)})
+            ' У OEM_Apps нет ни initflashfiles.txt, ни .rgu: меню пакета предлагает создать оба
+            rightClick(tree.Nodes(0).Nodes(0))
+            Assert.All(items, Sub(i) Assert.True(i.Available))
+            rightClick(tree.Nodes(0))
+            Assert.All(items, Sub(i) Assert.False(i.Available))
+            f.Dispose()
+        End Sub
+
+        <Fact>
+        Public Sub MovingUngroupedPackageIntoGroupIsAConfigurationChange()
+            Dim f = KitchenTests.OpenKitchen(SampleKitchen.Write(SampleKitchen.NewFolder()))
+            Dim tree As TreeView = KitchenTests.Ctl(f, "PkgTreeView")
+            Dim def As TreeView = KitchenTests.Ctl(f, "PkgDefaultTreeView")
+            tree.SelectedNode = tree.Nodes(0)
+            def.SelectedNode = def.Nodes.Cast(Of TreeNode).First(Function(x) x.Text.EndsWith("PhoneRedist"))
+            ' Как после сохранения конфигурации (открытие из option.xml считается изменением)
+            f.ConfigChanged = False
+            f.GetType().GetMethod("cntDefPkgTree_Move_Click", Flags).Invoke(f, {Nothing, EventArgs.Empty})
+            Assert.True(tree.Nodes(0).Nodes.Cast(Of TreeNode).Any(Function(x) x.Text.EndsWith("PhoneRedist")))
+            Assert.True(f.ConfigChanged)
+            f.Dispose()
+        End Sub
+
+        <Fact>
+        Public Sub ChosenBuildStaysSelectedAfterReopening()
+            Dim root As String = SampleKitchen.Write(SampleKitchen.NewFolder())
+            For Each b As String In {"21109", "21110"}
+                My.Computer.FileSystem.CopyDirectory(Path.Combine(root, "SYS"), Path.Combine(root, "SYS_" & b))
+            Next
+            ' Расширенный режим (-adv) показывает список сборок
+            Global.OsBuilder.mdl_SettingsINI.Settings.SetAdvMode(True)
+            Try
+                Dim f = KitchenTests.OpenKitchen(root)
+                Dim box As ToolStripComboBox = KitchenTests.Ctl(f, "btnPkgTreeBuildNumber")
+                box.SelectedIndex = box.Items.IndexOf("Build - 21109")
+                Assert.Equal("21109", f.CurrentBuild)
+                Assert.Equal(Path.Combine(root, "SYS_21109"), f.SysFolderPath)
+                f.Dispose()
+            Finally
+                Global.OsBuilder.mdl_SettingsINI.Settings.SetAdvMode(False)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub BuildStoppedByMissingTemplateWritesLogAndEnablesWindow()
+            Dim root As String = SampleKitchen.Write(SampleKitchen.NewFolder())
+            File.Delete(Path.Combine(root, "ROM", "ROM.tpl"))
+            Dim f = KitchenTests.OpenKitchen(root)
+            Assert.NotEmpty(KitchenTests.Answering(DialogResult.OK, Sub() KitchenTests.Ctl(f, "btnPkgTreeBuild").PerformClick()))
+            Assert.Contains("Не найден шаблон", File.ReadAllText(Path.Combine(root, "Temp", "BuildLog.txt")))
+            Assert.True(CType(KitchenTests.Ctl(f, "PkgTreeView"), TreeView).Enabled)
+            f.Dispose()
+        End Sub
     End Class
 End Namespace

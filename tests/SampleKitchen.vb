@@ -17,7 +17,7 @@ Namespace OsBuilder.Tests
         Public Shared ReadOnly GuidLang0419 As New Guid("22222222-0000-0000-0000-000000000419")
         Public Shared ReadOnly GuidExtTool As New Guid("33333333-0000-0000-0000-000000000001")
 
-        ' Самоподписанный сертификат CN=OEM (DER) для OEM\oem.cer: сборка добавляет его в манифесты
+        ' Самоподписанный сертификат CN=OEM (DER) для OEM\OEM.cer: сборка добавляет его в манифесты
         Private Const OemCer As String =
             "MIIBdDCCARmgAwIBAgIUekzIjMPkSljmhjece8KALPeAmiIwCgYIKoZIzj0EAwIwDjEMMAoGA1UEAwwDT0VNMCAXDTI2MTIxNDIx" &
             "NTMxNVoYDzIxMjYxMTIwMjE1MzE1WjAOMQwwCgYDVQQDDANPRU0wWTATBgcqhkjOPQIBBggqhkjOPQMBBwNCAASE9CdYkh0Nzt6u" &
@@ -101,6 +101,7 @@ Namespace OsBuilder.Tests
             Dim m As New Global.OsBuilder.DeviceManifest("Pkg")
             m.GuidPackage = Guid.NewGuid()
             m.Version = New Global.OsBuilder.VersionInfo(5, 2, 1, 21234)
+            m.CPUIdentifier = Global.OsBuilder.ProcessorIdEnum.ARMV4I
             m.AddFile("a.txt", &H10000000UI, 0UI, 12UI)
             m.AddModule(nkDir) : m.AddModule(s1.mPath) : m.AddModule(s0.mPath)
             m.Write(dir)
@@ -172,6 +173,7 @@ Namespace OsBuilder.Tests
             Dim m As New Global.OsBuilder.DeviceManifest(name)
             m.GuidPackage = g
             m.Version = New Global.OsBuilder.VersionInfo(5, 2, 1, 21234)
+            m.CPUIdentifier = Global.OsBuilder.ProcessorIdEnum.ARMV4I
             For Each f In files
                 ' .rgu пишутся в UTF-16, как их ждёт rgucomp
                 File.WriteAllText(Path.Combine(pkgDir, f.Key), f.Value, If(f.Key.EndsWith(".rgu"), Text.Encoding.Unicode, Text.Encoding.Default))
@@ -201,15 +203,16 @@ Namespace OsBuilder.Tests
             Dim work As String = Path.Combine(root, "Temp", "sample")
             Directory.CreateDirectory(work)
             NewModule(work, "drv.dll")
-            ' ril.dll несёт строку версии CE, которую OpenRootFolder ищет в SYS\...\PhoneRedist\ril.dll\S000
+            ' ril.dll (поправка, как у drv.dll) несёт строку версии CE, которую OpenRootFolder ищет в SYS\...\PhoneRedist\ril.dll\S000
             Dim ril As String = NewModule(work, "ril.dll")
             Dim s0(&H1FF) As Byte
+            BitConverter.GetBytes(&H1F01100UI).CopyTo(s0, &H10)
             Text.Encoding.Unicode.GetBytes("Windows CE: (0x5) (0x2) (21234) (2008-05-01 12:00:00)" & Chr(0)).CopyTo(s0, &H40)
             File.WriteAllBytes(Path.Combine(ril, "S000"), s0)
 
             Dim oem As String = Path.Combine(root, "OEM")
             Directory.CreateDirectory(oem)
-            File.WriteAllBytes(Path.Combine(oem, "oem.cer"), Convert.FromBase64String(OemCer))
+            File.WriteAllBytes(Path.Combine(oem, "OEM.cer"), Convert.FromBase64String(OemCer))
             Dim sys As String = Path.Combine(root, "SYS")
             WritePackage(Path.Combine(oem, "OEM_Drivers"), GuidOemDrivers, "OEM_Drivers", "Drivers",
                          New Dictionary(Of String, String) From {
