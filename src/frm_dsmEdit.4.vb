@@ -45,6 +45,13 @@ Partial Public Class frm_dsmEdit
                 DSMData.InterfaceVersion.QFELevel = m.InterfaceVersion.QFELevel
             End If
 
+            If frm.CopyPrevVersion Then
+                DSMData.PreviousVersion.Major = m.PreviousVersion.Major
+                DSMData.PreviousVersion.Minor = m.PreviousVersion.Minor
+                DSMData.PreviousVersion.BuildNumber = m.PreviousVersion.BuildNumber
+                DSMData.PreviousVersion.QFELevel = m.PreviousVersion.QFELevel
+            End If
+
             If frm.CopyDependent Then
                 ' Unlike shadows and certificates, no Contains check is made here before adding.
                 For Each d As DependentEntry In m.getDependentEntries

@@ -62,6 +62,12 @@ Public Class frm_dsmEdit_copy
         End Get
     End Property
 
+    Public ReadOnly Property CopyPrevVersion() As Boolean
+        Get
+            Return Me.chkCopyPrevVersion.Checked
+        End Get
+    End Property
+
     Public ReadOnly Property CopyDependent() As Boolean
         Get
             Return Me.chkCopyDependent.Checked

@@ -594,9 +594,9 @@ Public Class frm_regView1
             .WriteLine("REGEDIT4")
             .WriteLine()
             For i As Integer = 0 To RegKeys.KeysCount - 1
-                ' Every key whose upper-cased name starts with the selected key's name is written,
-                ' so subkeys are exported with it.
-                If RegKeys(i).SimpleName.ToUpper.StartsWith(nodeName) Then
+                ' The selected key and every key below it (its name and a backslash start the
+                ' upper-cased name) are written; a sibling such as KEYEXTRA is not.
+                If (RegKeys(i).SimpleName.ToUpper & "\").StartsWith(nodeName & "\") Then
                     .WriteLine("[" & RegKeys(i).SimpleName & "]")
                     If RegKeys(i).ParametersCount > 0 Then
                         For j As Integer = 0 To RegKeys(i).ParametersCount - 1
@@ -623,7 +623,7 @@ Public Class frm_regView1
             .WriteLine("REGEDIT4")
             .WriteLine()
             For i As Integer = 0 To RegKeys.KeysCount - 1
-                If RegKeys(i).SimpleName.ToUpper.StartsWith(nodeName) Then
+                If (RegKeys(i).SimpleName.ToUpper & "\").StartsWith(nodeName & "\") Then
                     .WriteLine("[-" & RegKeys(i).SimpleName & "]")
                 End If
             Next

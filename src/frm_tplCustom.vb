@@ -331,6 +331,9 @@ Public Class frm_tplCustom
         IMGFS1 = Nothing
         ROM2 = Nothing
         IMGFS2 = Nothing
+        ' The XIP file chosen for the previous image is deleted with TEMP\TPL below.
+        chkXipFile.Checked = False
+        txtXipFilePath.Text = ""
 
         Try
             ROM1 = RomClass.Read(fname)
@@ -724,6 +727,8 @@ err1:
     Private Sub cmbImgfsCompression_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbImgfsCompression.SelectedIndexChanged
         If isOpening Then Return
         IMGFS2.CompressionType = CStr(cmbImgfsCompression.Items(cmbImgfsCompression.SelectedIndex))
+        ' The file saved as the IMGFS partition carries the choice, as in the build.
+        ImgfsClass.SetCompressionType(_pathImgfsNew, IMGFS2.CompressionType)
         RefreshFormData()
     End Sub
 

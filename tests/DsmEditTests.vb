@@ -14,6 +14,27 @@ Namespace OsBuilder.Tests
             End Using
         End Sub
 
+        ' "Копировать из..." с отметкой "Копировать предыдущую версию" переносит предыдущую версию другого манифеста
+        <Fact>
+        Public Sub CopyFromAnotherManifestTakesPreviousVersion()
+            Dim dir As String = SampleKitchen.NewFolder()
+            Dim src As New Global.OsBuilder.DeviceManifest("Src") With {.GuidPackage = Guid.NewGuid()}
+            src.PreviousVersion = New Global.OsBuilder.VersionInfo(6, 5, 4, 3)
+            src.Write(dir)
+            Dim dst As New Global.OsBuilder.DeviceManifest("Dst") With {.GuidPackage = Guid.NewGuid()}
+            dst.Write(dir)
+            Using f As New Global.OsBuilder.frm_dsmEdit()
+                f.OpenDsm(dst.FileName)
+                f.dlgFileOpen.FileName = src.FileName
+                KitchenTests.Answering(Windows.Forms.DialogResult.OK, Sub() f.mnu_copydata.PerformClick(),
+                                       Sub(d)
+                                           CType(d, Global.OsBuilder.frm_dsmEdit_copy).chkCopyPrevVersion.Checked = True
+                                           CType(d, Global.OsBuilder.frm_dsmEdit_copy).OK_Button.PerformClick()
+                                       End Sub)
+                Assert.Equal(src.PreviousVersion.ToString, f.dmData.PreviousVersion.ToString)
+            End Using
+        End Sub
+
         ' Манифест образцовой кухни проходит проверку полей перед сохранением: тип процессора известен
         <Fact>
         Public Sub SampleKitchenManifestPassesSaveCheck()

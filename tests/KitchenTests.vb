@@ -21,13 +21,20 @@ Namespace OsBuilder.Tests
             Return f.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
         End Function
 
-        ' Пока идёт действие, каждое окно MessageBox закрывается с ответом answer; возвращает их заголовки
-        Friend Shared Function Answering(ByVal answer As DialogResult, ByVal action As Action) As List(Of String)
+        ' Пока идёт действие, отвечает на модальные окна: MessageBox - ответом answer, выбор файла - своей кнопкой
+        ' (имя файла задано заранее), другое окно - действием onForm. Возвращает заголовки окон MessageBox
+        Friend Shared Function Answering(ByVal answer As DialogResult, ByVal action As Action, Optional ByVal onForm As Action(Of Form) = Nothing) As List(Of String)
             Dim seen As New List(Of String)
+            Dim done As New List(Of Form)
             Using t As New Timer With {.Interval = 100}
                 AddHandler t.Tick, Sub()
-                                       For Each o As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                                           seen.Add(o.Text) : o.DialogResult = answer
+                                       For Each o As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso Not done.Contains(x)).ToList()
+                                           done.Add(o)
+                                           Select Case o.GetType().Name
+                                               Case "MessageBoxForm" : seen.Add(o.Text) : o.DialogResult = answer
+                                               Case "DialogForm" : CType(o.AcceptButton, Button).PerformClick()
+                                               Case Else : If onForm IsNot Nothing Then onForm(o)
+                                           End Select
                                        Next
                                    End Sub
                 t.Start() : action() : t.Stop()

@@ -71,5 +71,23 @@ Namespace OsBuilder.Tests
             Assert.Equal(head.Concat(hklm).Concat({""}), File.ReadAllLines(def, Encoding.Unicode))
             Assert.Equal(head.Concat(hkcu).Concat({""}), File.ReadAllLines(usr, Encoding.Unicode))
         End Sub
+
+        ' "Экспорт" и "Экспорт (для удаления)" в просмотре реестра берут ключ и его подключи, но не соседний ключ с тем же началом имени
+        <Fact>
+        Public Sub PreviewExportTakesKeyAndSubkeysOnly()
+            Dim root = SampleKitchen.NewFolder()
+            Dim rc As New Global.OsBuilder.RegComplex
+            rc.Import(WriteRgu(root, "Pkg", "a.rgu", "[HKEY_LOCAL_MACHINE\Drivers\Sub]", """A""=dword:1", "[HKEY_LOCAL_MACHINE\DriversExtra]", """B""=dword:2"))
+            Using f As New Global.OsBuilder.frm_regView1(rc)
+                f.regTree.SelectedNode = f.regTree.Nodes.Find("HKEY_LOCAL_MACHINE\DRIVERS", True)(0)
+                For Each item As Windows.Forms.ToolStripMenuItem In {f.cnt_KeysExport, f.cnt_KeysExportDel}
+                    f.dlgFileSave.FileName = Path.Combine(root, item.Name & ".rgu")
+                    KitchenTests.Answering(Windows.Forms.DialogResult.OK, Sub() item.PerformClick())
+                    Dim text As String = File.ReadAllText(f.dlgFileSave.FileName, Encoding.Unicode)
+                    Assert.Contains("HKEY_LOCAL_MACHINE\Drivers\Sub]", text)
+                    Assert.DoesNotContain("DriversExtra", text)
+                Next
+            End Using
+        End Sub
     End Class
 End Namespace
