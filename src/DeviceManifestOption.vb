@@ -263,8 +263,12 @@ Public Class DeviceManifestOption
         Dim intLevel As Integer
 
         Dim tmpPkgGroup As PackageGroupStructure
+        ' Set after reading element content, when the reader already sits on the next node.
+        Dim skipRead As Boolean = False
 
-        While (xmlReader.Read())
+        Try
+        While (skipRead OrElse xmlReader.Read())
+            skipRead = False
             If xmlReader.NodeType = XmlNodeType.Element Then
                 sName = xmlReader.Name.ToUpper
                 Select Case sName
@@ -305,14 +309,17 @@ Public Class DeviceManifestOption
                         End If
                         ' Reads the text and moves the reader past the end tag.
                         _packageGuid = xmlReader.ReadElementContentAsString()
+                        skipRead = True
                         If _packageGuid = "" Then
                             errSt = "Не указан, или указан неправильно параметр <Guid> пакета"
                             GoTo errHand
                         End If
                     Case "TIP"
                         _packageTip = xmlReader.ReadElementContentAsString()
+                        skipRead = True
                     Case "DESC"
                         _packageDescription = xmlReader.ReadElementContentAsString()
+                        skipRead = True
                     Case "GROUP"
                         ' Reset for each element so one Group's attributes never carry into the
                         ' next.
@@ -354,10 +361,11 @@ Public Class DeviceManifestOption
                 End Select
             End If
         End While
-
+        Finally
         If xmlReader.ReadState <> System.Xml.ReadState.Closed Then
             xmlReader.Close()
         End If
+        End Try
 
         ' Reached only without errors, so a failed read leaves the group list as it was.
         Dim i As Integer
@@ -387,6 +395,7 @@ errHand:
         sttng.IndentChars = "    "
 
         Dim xwr As XmlWriter = XmlWriter.Create(FileName, sttng)
+        Try
 
         ' True gives standalone="yes" in the declaration.
         xwr.WriteStartDocument(True)
@@ -444,6 +453,8 @@ errHand:
         xwr.WriteEndElement()
         xwr.WriteEndDocument()
         xwr.Flush()
+        Finally
         xwr.Close()
+        End Try
     End Sub
 End Class
