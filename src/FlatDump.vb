@@ -153,7 +153,7 @@ Public Class FlatDump
 
             ' packages.sof is a flat list of 16-byte package GUIDs, so a 48-byte file yields three
             ' .dsm names.
-            For i = 0 To (dsmPkgSize / 16) - 1
+            For i = 0 To (dsmPkgSize \ 16) - 1
                 buf = binRead.ReadBytes(16)
                 ' Each name is the GUID in lowercase hyphenated form plus ".dsm", so .dsm files
                 ' must be named that way to be found.
