@@ -48,7 +48,7 @@ Friend Class ImgfsClass
         Get
             ' BuildImgfsFromDump uses this field at offset 36 as the block size for padding and
             ' for counting free blocks.
-            Return rdWordArray(36, _imgfsHeader)
+            Return rdDwordArray(36, _imgfsHeader)
         End Get
         Set(ByVal value As UInt32)
             wrDwordArray(value, 36, _imgfsHeader)
