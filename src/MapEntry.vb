@@ -92,7 +92,7 @@ Class MapEntry
             result = result & (HexSTR(_start, 8, False) & " ").PadRight(27, "-"c) & " " & s
         Else
             ' The end is start plus size, e.g. start 0x1000 and size 0x200 print an end of 0x1200.
-            result = result & HexSTR(_start, 8, False) & "-" & HexSTR(_start + _size, 8, False) & " L" & HexSTR(_size, 8, False) & " " & s
+            result = result & HexSTR(_start, 8, False) & "-" & HexSTR(CUInt((CULng(_start) + _size) And &HFFFFFFFFUL), 8, False) & " L" & HexSTR(_size, 8, False) & " " & s
         End If
         If _name.EndsWith(vbNewLine) Then result = result & vbNewLine
         Return result
