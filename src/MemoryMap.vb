@@ -67,7 +67,7 @@ Friend Class MemoryMap
 
     Friend Sub Write(ByVal mapFile As String)
         Dim MapInfo As String = Me.ToString
-        Dim TextStream As StreamWriter
+        Dim TextStream As StreamWriter = Nothing
         Try
             ' Overwrites the file in UTF-16 with a byte order mark.
             TextStream = New StreamWriter(mapFile, False, System.Text.Encoding.Unicode)
@@ -77,6 +77,12 @@ Friend Class MemoryMap
             TextStream.Close()
             TextStream = Nothing
         Catch ex As Exception
+            If TextStream IsNot Nothing Then
+                Try
+                    TextStream.Dispose()
+                Catch
+                End Try
+            End If
             TextStream = Nothing
             Throw New Exception(ex.Message)
         End Try
