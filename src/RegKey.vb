@@ -100,8 +100,8 @@ Public Class RegKey
    Optional ByVal PackageName As String = "", _
    Optional ByVal LineNumber As String = "" _
                 )
-        If _Parameters.ContainsKey(ParameterName.ToUpper) Then
-            Dim param As RegParam = _Parameters.Item(ParameterName.ToUpper)
+        If _Parameters.ContainsKey(Trim(ParameterName).ToUpper) Then
+            Dim param As RegParam = _Parameters.Item(Trim(ParameterName).ToUpper)
             param.Value = ParameterValue
 
             Dim entry As RegParamUpdateEntry
