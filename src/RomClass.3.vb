@@ -9,7 +9,7 @@ Partial Class RomClass
         Dim PartOffset As ULong = Me._mbrStart + (Me.partSectBefore(PartitionNumber) * Me._sectSize)
         Dim PartSize As ULong = Me.partSectCount(PartitionNumber) * Me._sectSize
         Try
-            Dim fStr As FileStream = File.OpenRead(Me._romFileName)
+            Using fStr As FileStream = File.OpenRead(Me._romFileName)
             '  align by IMGFS
             If Me.partType(PartitionNumber) = &H25 Then
                 Dim fPosition As Int64 = FindSignature(PartOffset, fStr, Sign_IMGFS, PartOffset + PartSize)
@@ -21,9 +21,10 @@ Partial Class RomClass
                 End If
             End If
             Call ExtractData(PartOffset, fStr, PartSize, OutputFilePath)
-            fStr.Close() : fStr = Nothing
+            End Using
         Catch ex As Exception
             RetMsg = ex.Message
+            Throw
         End Try
     End Sub
     ''' <summary>
