@@ -86,6 +86,7 @@ RaiseException:
         BRead.Close() : fStr.Close() : BRead = Nothing : fStr = Nothing
         Return newInstance
 RaiseException2:
+        BRead.Close() : fStr.Close()
         BRead = Nothing : fStr = Nothing : newInstance = Nothing
         Throw New Exception(RetMsg)
     End Function
@@ -120,6 +121,7 @@ RaiseException2:
         ' FileMode.Create truncates an existing file. The output begins with the MBR, so partition
         ' offsets count from it.
         Dim fStr As FileStream = IO.File.Open(fileName, FileMode.Create, FileAccess.ReadWrite)
+        Try
         Call WriteMBR(fStr)
         For i As Integer = 1 To Me.partCount
             ' Slots without a source file are skipped.
@@ -144,7 +146,9 @@ RaiseException2:
             binWR.Close()
             binWR = Nothing
         End If
-        fStr.Close()
+        Finally
+            fStr.Close()
+        End Try
         fStr = Nothing
     End Sub
 
