@@ -74,7 +74,7 @@ Partial Friend Class RomClass
             For i = 0 To flReservedBytes.Length - 1 : MbrArray(SectorSize + 16 + i) = flReservedBytes(i) : Next
         End If
         ' Flash region ( reserv OS, ETEL, SSD)
-        For i = 0 To 28 * flRegCount : MbrArray(i + _frStart) = 0 : Next
+        For i = 0 To 28 * flRegCount - 1 : MbrArray(i + _frStart) = 0 : Next
         ' Regions are counted as total entry bytes, 28 per entry, so two regions store 56.
         FlashEntriesBytes = flRegCount * 28
 
