@@ -216,7 +216,7 @@ Friend Class RomHeaderClass
 	'shared methods
 	Friend Shared Function Read(ByVal fileName As String) As RomHeaderClass
 		Dim binReader As IO.BinaryReader
-		Dim binFile As IO.FileStream
+		Dim binFile As IO.FileStream = Nothing
 		Dim rhc As New RomHeaderClass
 		Try
 			binFile = IO.File.OpenRead(fileName)
@@ -231,6 +231,7 @@ Friend Class RomHeaderClass
 		Catch ex As Exception
 			rhc = Nothing
 			binReader = Nothing
+			If binFile IsNot Nothing Then binFile.Close()
 			binFile = Nothing
 			' Any failure is rethrown as a plain Exception carrying only the original message.
 			' Callers cannot catch by specific exception type.
