@@ -489,6 +489,7 @@ Partial Class XipClass
         End If
 
         Dim inStream As FileStream = File.OpenRead(_xipFileNameOriginal)
+        Try
         Dim br As New BinaryReader(inStream)
 
         Dim outStream As FileStream = File.Create(Path.Combine(OutputFilePath, ext))
@@ -505,6 +506,9 @@ Partial Class XipClass
         outStream.Flush()
         outStream.Close()
         outStream = Nothing
+        Finally
+            If inStream IsNot Nothing Then inStream.Close()
+        End Try
 
         ' Keeps only the low three ROM attribute bits, the same bits DumpXIP maps to ReadOnly,
         ' Hidden and System.
@@ -793,6 +797,7 @@ Partial Class XipClass
         ' little-endian values of their declared width: 4 bytes for the PP sizes and 8 for
         ' _nkCPUSpeed.
         Dim bw As New BinaryWriter(fs, New UnicodeEncoding())
+        Try
         Dim i As Integer
         Dim M As Integer
 
@@ -973,8 +978,10 @@ Partial Class XipClass
 
         End If
 
+        Finally
         bw.Close()
         fs.Close()
+        End Try
         bw = Nothing
         fs = Nothing
     End Sub
@@ -1134,7 +1141,7 @@ Partial Class XipClass
             End With
         Next
         For Each fi As FileEntryClass In _files
-            mm.Add(New MapEntry(fi.LoadOffset, RoundAddr(fi.RealFileSize, 4, True), "filedata " & fi.FileName, False))
+            mm.Add(New MapEntry(fi.LoadOffset, RoundAddr(fi.CompressFileSize, 4, True), "filedata " & fi.FileName, False))
             mm.Add(New MapEntry(fi.physOffset, fi.Size, fi.ToText(fi.Number), False))
             mm.Add(New MapEntry(fi.FileNameOffset, RoundAddr(fi.FileName.Length + 1, 4, True), "filename " & fi.FileName, False))
 
