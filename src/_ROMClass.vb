@@ -142,9 +142,11 @@ Friend Class _ROMClass
         Catch e As Exception
             rom = Nothing
             r = Nothing
+            If s IsNot Nothing Then s.Close()
             s = Nothing
 
-            Throw New Exception(err)
+            If String.IsNullOrEmpty(err) Then err = e.Message
+            Throw New Exception(err, e)
         End Try
     End Function
 
