@@ -128,6 +128,7 @@ Friend Class _VMClass
 
 ReadFailed:
         vm = Nothing
+        If s IsNot Nothing Then s.Close()
         r = Nothing
         s = Nothing
 
