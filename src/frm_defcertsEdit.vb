@@ -91,6 +91,7 @@ Public Class frm_defcertsEdit
             ' and is not refreshed.
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             DefCertsData.Clear()
+            If io IsNot Nothing Then io.Close()
             io = Nothing
             Exit Function
         End Try
@@ -120,10 +121,19 @@ Public Class frm_defcertsEdit
             File.SetAttributes(dFile, sAttr)
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Try
+                If io IsNot Nothing Then io.Close()
+            Catch
+            End Try
+            Try
+                If File.Exists(dFile) Then File.SetAttributes(dFile, sAttr)
+            Catch
+            End Try
             io = Nothing
             Exit Function
         End Try
         changesFlag = False
+        Return True
     End Function
 #End Region
 
@@ -206,7 +216,7 @@ Public Class frm_defcertsEdit
                 Case Windows.Forms.DialogResult.Cancel : e.Cancel = True
                 Case Windows.Forms.DialogResult.Yes
                     If Not SaveEmptyFile() Then e.Cancel = True : Exit Sub
-                    SaveDefaultCertsFile(DefCertsPath)
+                    If Not SaveDefaultCertsFile(DefCertsPath) Then e.Cancel = True
             End Select
         End If
     End Sub
@@ -268,6 +278,7 @@ Public Class frm_defcertsEdit
             io.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            If io IsNot Nothing Then io.Close()
             io = Nothing
             Exit Sub
         End Try
@@ -296,7 +307,7 @@ Public Class frm_defcertsEdit
             grdCerts.Rows(dlgResult).Cells(0).ToolTipText = "Действителен: с " & DefCertsData(dlgResult).GetEffectiveDateString() & " по " & DefCertsData(dlgResult).GetExpirationDateString & vbCrLf & "Subject: " & DefCertsData(dlgResult).Subject
         Next
         ' Selecting the last row highlights the most recently added certificate.
-        If grdCerts.Rows.Count > 0 Then grdCerts.Rows(grdCerts.Rows.Count - 1).Cells(0).Selected = True
+        If grdCerts.Rows.Count > 0 Then grdCerts.CurrentCell = grdCerts.Rows(grdCerts.Rows.Count - 1).Cells(0)
         CheckValues()
         changesFlag = True
     End Sub
@@ -322,6 +333,10 @@ Public Class frm_defcertsEdit
             io.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Try
+                If io IsNot Nothing Then io.Close()
+            Catch
+            End Try
             io = Nothing
             Exit Sub
         End Try
