@@ -431,6 +431,7 @@ Partial Public Class frm_dsmEdit
 		Me.Refresh()
 
 		Me.Cursor = Cursors.Default
+		Return True
 	End Function
 
 
