@@ -117,7 +117,7 @@ Partial Public Class frm_dsmEdit
 
     '<---- Add module
     Private Sub cnt_FileEntry_AddModule_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cnt_FileEntry_AddModule.Click
-        If DSMFolder <> "" Then dlgFileOpen.InitialDirectory = DSMFolder
+        If DSMFolder <> "" Then dlgFolderOpen.SelectedPath = DSMFolder
 
         dlgFolderOpen.Description = cnt_FileEntry_AddModule.Text
         If dlgFolderOpen.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
