@@ -259,7 +259,7 @@ Partial Public Class frm_dsmEdit
     ' сертификаты: удаления выбранных
     Private Sub cnt_Certs_Del_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cnt_Certs_Del.Click
         Dim idx As Integer
-        For idx = 0 To certListView.SelectedItems.Count - 1
+        For idx = certListView.SelectedItems.Count - 1 To 0 Step -1
             ' The list row index is used as a position in DSMData.Certificates, so list order must
             ' match collection order.
             DSMData.DeleteCertificate(DSMData.Certificates(certListView.SelectedItems(idx).Index))
@@ -280,9 +280,12 @@ Partial Public Class frm_dsmEdit
             ' existing files of the same name in the chosen folder.
             fs = IO.File.Open(IO.Path.Combine(dlgFolderOpen.SelectedPath, idx & ".cer"), IO.FileMode.Create)
             ' GetRawCertData returns the encoded certificate bytes, which are written unchanged.
-            fs.Write(DSMData.Certificates(idx).GetRawCertData, 0, DSMData.Certificates(idx).GetRawCertData.Length)
-            fs.Flush()
-            fs.Close()
+            Try
+                fs.Write(DSMData.Certificates(idx).GetRawCertData, 0, DSMData.Certificates(idx).GetRawCertData.Length)
+                fs.Flush()
+            Finally
+                fs.Close()
+            End Try
         Next
         fs = Nothing
     End Sub
@@ -581,7 +584,7 @@ Partial Public Class frm_dsmEdit
                 ' Moves the caret back by one to make up for the removed character. For example,
                 ' typing "x" into "12x34" with the caret at 3 gives "1234" (length 4), so the
                 ' caret goes to 2.
-                If ss < MS.Length Then ss = ss - 1
+                If ss > 0 AndAlso ss < MS.Length Then ss = ss - 1
                 txtPkgGuid.Text = MS
                 txtPkgGuid.SelectionStart = ss
                 txtPkgGuid.SelectionLength = 0
@@ -607,7 +610,7 @@ Partial Public Class frm_dsmEdit
             If Array.IndexOf(Chars, ch) < 0 Then
                 MS = MS.Replace(ch, "")
 
-                If ss < MS.Length Then ss = ss - 1
+                If ss > 0 AndAlso ss < MS.Length Then ss = ss - 1
                 txtIntGuid.Text = MS
                 txtIntGuid.SelectionStart = ss
                 txtIntGuid.SelectionLength = 0
