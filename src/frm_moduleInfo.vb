@@ -182,6 +182,7 @@ Class frm_moduleInfo
         For Each imgSubsystemID As IMAGE_SUBSYSTEM_TYPE In [Enum].GetValues(GetType(IMAGE_SUBSYSTEM_TYPE))
             If mImage.e32_rom.e32_subsys = imgSubsystemID Then Info &= [Enum].GetName(GetType(IMAGE_SUBSYSTEM_TYPE), imgSubsystemID) & vbCrLf
         Next
+        txtLog.AppendText(Info & vbCrLf)
     End Sub
 
     ''' <summary>
@@ -200,10 +201,10 @@ Class frm_moduleInfo
 #Region " MenuStrip "
 
     ''' <summary>
-    ''' Load runs after the constructor, so this replaces any title OpenModule set there.
+    ''' Load runs after the constructor, so the plain title is set only when no module was opened there.
     ''' </summary>
     Private Sub frm_main_Load(ByVal sender As [Object], ByVal e As EventArgs) Handles MyBase.Load
-        Me.Text = frmTitle
+        If mImage Is Nothing Then Me.Text = frmTitle
     End Sub
 
     Private Sub mnu_FileOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_FileOpen.Click
@@ -250,11 +251,11 @@ Class frm_moduleInfo
 
         For Each imgScnEnum As IMAGE_SCN_ENUM In [Enum].GetValues(GetType(IMAGE_SCN_ENUM))
             ' The alignment field under &HF00000 holds one number, not separate bits, so an exact
-            ' match is listed here. Any other value falls through to the bitwise test below.
+            ' match is listed here. Values inside that field are never tested bitwise below.
             Dim Tmp = mo32FlagsValue And &HF00000
             If Tmp <> 0 AndAlso Tmp = imgScnEnum Then
                 Info = Info & HexSTR(imgScnEnum, 8, False) & " - " & [Enum].GetName(GetType(IMAGE_SCN_ENUM), imgScnEnum) & vbCrLf
-            ElseIf mo32FlagsValue And imgScnEnum Then
+            ElseIf (imgScnEnum And &HF00000) = 0 AndAlso (mo32FlagsValue And imgScnEnum) <> 0 Then
                 Info = Info & HexSTR(imgScnEnum, 8, False) & " - " & [Enum].GetName(GetType(IMAGE_SCN_ENUM), imgScnEnum) & vbCrLf
             End If
         Next
