@@ -12,7 +12,7 @@ Public Class frm_moduleInfo_RelocTable
     Friend Sub New(ByVal rTable As SortedList(Of UInt32, RelocEntry))
         InitializeComponent()
         ' All rows are added in one call, then row i takes the i-th entry in ascending key order.
-        grdRelocTable.Rows.Add(rTable.Count)
+        If rTable.Count > 0 Then grdRelocTable.Rows.Add(rTable.Count)
         For i As Integer = 0 To rTable.Count - 1
             grdRelocTable.Item(0, i).Value = HexSTR(rTable.Values(i).AddrFromTable, 8, False)
             ' The section index is padded to three digits, e.g. 5 gives S005.
