@@ -833,7 +833,13 @@ BuildRgu:
         Dim tmpdsm As DeviceManifest
         ' This runs only after the four files are in Dump, because their entries are added from
         ' those paths. If no package was named metadata, Metadata is still Guid.Empty and the
-        ' manifest name is built from it.
+        ' build stops here.
+        If Metadata = Guid.Empty Then
+            strPkgFirstNang = "Не найден пакет metadata"
+            txtLog.AppendText(vbNewLine & strPkgFirstNang & vbNewLine)
+            MessageBox.Show(strPkgFirstNang, Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            GoTo BuildError
+        End If
         tmpdsm = DeviceManifest.Read(Path.Combine(strDumpPath, strFileMetaDSM))
         tmpdsm.AddFile(Path.Combine(strDumpPath, "default.hv"), True)
         tmpdsm.AddFile(Path.Combine(strDumpPath, "user.hv"), True)
@@ -1004,6 +1010,7 @@ RomMissed:
 
         Dim RebaseResult2 As DialogResult = rebaseDlg2.ShowDialog()
         Dim Rb2ErrorResult As String = rebaseDlg2.ErrorResult
+        rebaseDlg2.Dispose()
         rebaseDlg2 = Nothing
 
         ' Any result other than OK, Cancel or Abort falls through and the build continues.
@@ -1109,7 +1116,14 @@ ImgfsError:
                                       Settings.OsBuilder.BuildImgfsFreeMb, Settings.OsBuilder.BuildImgfsV2)
 
             ' "Ok" is logged only for a zero result.
-            If intIMGFSCompressionType = 0 Then txtLog.AppendText("Ok" & vbNewLine & vbNewLine)
+            If intIMGFSCompressionType = 0 Then
+                txtLog.AppendText("Ok" & vbNewLine & vbNewLine)
+            Else
+                strIMGFSMsg = "Ошибка при сборке раздела IMGFS"
+                txtLog.AppendText(vbNewLine & strIMGFSMsg & vbNewLine)
+                MessageBox.Show(strIMGFSMsg, Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                GoTo BuildError
+            End If
 
             srti = ImgfsClass.Read(Path.Combine(tempPath, "imgfs_new.bin"))
 
