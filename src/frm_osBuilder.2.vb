@@ -336,7 +336,7 @@ Partial Public Class frm_osBuilder
     ''' </summary>
     Private Function GetRelPath(ByVal fullPath As String) As String
         Dim relPath As String = fullPath
-        If relPath.StartsWith(RootPath) Then
+        If relPath.StartsWith(RootPath & IO.Path.DirectorySeparatorChar) Then
             relPath = relPath.Substring(RootPath.Length + 1)
         End If
 
@@ -467,6 +467,7 @@ Partial Public Class frm_osBuilder
             fs = Nothing
 
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
             brPkgXml = Nothing
             fs = Nothing
             Throw New Exception(ex.Message)
@@ -553,14 +554,14 @@ Partial Public Class frm_osBuilder
             If Not pkgListSelected.Contains(EachPkg) Then
                 pkgListPriority.Remove(EachPkg)
             Else
-                pkgListSelected.Remove(EachPkg)
+                pkgListSelected.RemoveAll(Function(g As Guid) g.Equals(EachPkg))
             End If
         Next
         ' Packages with no entry are added in GUID-text order, so the result does not depend on
         ' dictionary order.
         Dim pkgListUnSorted As New SortedList(Of String, Guid)
         For Each EachPkg As Guid In pkgListSelected
-            pkgListUnSorted.Add(EachPkg.ToString(), EachPkg)
+            pkgListUnSorted(EachPkg.ToString()) = EachPkg
         Next
         For Each EachItem As Guid In pkgListUnSorted.Values
             pkgListPriority.Add(EachItem, pkgPriorityDef)
