@@ -130,6 +130,11 @@ Partial Public Class frm_osBuilder
         My.Computer.FileSystem.CurrentDirectory = NB0Dir
         dumpStatus = mdl_CommonFunctions.Execute(Path.Combine(toolPath, "ImgfsToDump.exe"), "imgfs.bin", NB0Dir, True, "Imgfs.log")
         MsgBox(dumpStatus)
+        If dumpStatus <> 0 Then
+            txtLog.AppendText("Ошибка " & dumpStatus & vbCrLf)
+            My.Computer.FileSystem.CurrentDirectory = currDirdumpTool
+            Exit Sub
+        End If
 
         txtLog.AppendText("Ok" & vbCrLf)
         My.Computer.FileSystem.CurrentDirectory = currDirdumpTool
@@ -240,7 +245,7 @@ Partial Public Class frm_osBuilder
         If ConfigChanged Then
             Dim Answer As DialogResult = SaveConfigDialog()
             If Answer = DialogResult.Cancel Then
-                mnu_Mode.SelectedIndex = 0
+                mnu_Mode.SelectedIndex = CInt(programMode)
                 Return
             ElseIf Answer = DialogResult.Yes Then
                 ' ... если пользователь выбрал сохранить конфигурацию, сохраняем и, 
@@ -250,7 +255,7 @@ Partial Public Class frm_osBuilder
                 ' SelectedIndex raises this event again, and the check at the top returns when the
                 ' index equals programMode.
                 If ConfigChanged Then
-                    mnu_Mode.SelectedIndex = 0
+                    mnu_Mode.SelectedIndex = CInt(programMode)
                     Return
                 End If
             End If
