@@ -41,7 +41,7 @@ Public Class frm_osBuilder_About
         Dim comment As String = ""
         Dim updBinReader As BinaryReader
         Dim updHttpRequest As Net.HttpWebRequest
-        Dim updHttpResponse As Net.HttpWebResponse
+        Dim updHttpResponse As Net.HttpWebResponse = Nothing
         Dim crtBinReader As BinaryReader
         Dim updMemStream As MemoryStream
 
@@ -104,6 +104,7 @@ Public Class frm_osBuilder_About
             MessageBox.Show(updStr, frm_osBuilder.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
             updBinReader = Nothing
+            If updHttpResponse IsNot Nothing Then updHttpResponse.Close()
             updHttpResponse = Nothing
             updHttpRequest = Nothing
             crtBinReader = Nothing
