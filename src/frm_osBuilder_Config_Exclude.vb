@@ -54,7 +54,7 @@ Public Class frm_osBuilder_Config_Exclude
 			' Tabs are removed and lines trimmed and lowercased before dedup, so " Foo.DLL\t" and
 			' "foo.dll" become one key "foo.dll"; the SortedList also returns them sorted.
 			curlst = Replace(curlst, vbTab, "").Trim.ToLower
-			If Not outSl.ContainsKey(curlst) Then outSl.Add(curlst, curlst)
+			If curlst <> "" AndAlso Not outSl.ContainsKey(curlst) Then outSl.Add(curlst, curlst)
 		Next
 		ConfigExclList.Clear()
 		txtConfigFilesExclude.Clear()
@@ -83,7 +83,7 @@ Public Class frm_osBuilder_Config_Exclude
 		For k As Integer = 0 To items.Length - 1
 			curlst = items(k)
 			curlst = Replace(curlst, vbTab, "").Trim.ToLower
-			If Not outSl.ContainsKey(curlst) Then outSl.Add(curlst, curlst)
+			If curlst <> "" AndAlso Not outSl.ContainsKey(curlst) Then outSl.Add(curlst, curlst)
 		Next
 		ConfigExclList.Clear()
 		txtConfigFilesExclude.Clear()
