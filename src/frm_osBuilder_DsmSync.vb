@@ -52,6 +52,13 @@ Public Class frm_osBuilder_DsmSync
             chkOem.Checked = False
         End If
 
+        If Directory.Exists(_sPath) Then
+            chkSys.Enabled = True
+        Else
+            chkSys.Enabled = False
+            chkSys.Checked = False
+        End If
+
     End Sub
 
     ''' <summary>
@@ -170,6 +177,7 @@ Public Class frm_osBuilder_DsmSync
         ' the run could start a second pass or close the form mid-write.
         btnOk.Enabled = False
         btnCancel.Enabled = False
+        _fPkgList.Clear()
 
         Dim f As String = "Поиск и анализ dsm в "
 
