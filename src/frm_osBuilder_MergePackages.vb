@@ -222,10 +222,10 @@ Public Class frm_osBuilder_MergePackages
         ' This deletes all top-level dsm files in the dump, not only the listed packages.
         fils = System.IO.Directory.GetFiles(_dmpPath, "*.dsm", SearchOption.TopDirectoryOnly)
         My.Application.DoEvents()
+        If Not isWorking Then Me.Close() : Exit Sub
         Dim iii As Integer
         For iii = 0 To fils.Length - 1
             My.Application.DoEvents()
-            If Not isWorking Then Me.Close() : Exit Sub
             File.SetAttributes(fils(iii), FileAttributes.Normal)
             File.Delete(fils(iii))
         Next
@@ -236,7 +236,6 @@ Public Class frm_osBuilder_MergePackages
 
         For iii = 0 To fils.Length - 1
             My.Application.DoEvents()
-            If Not isWorking Then Me.Close() : Exit Sub
             File.SetAttributes(fils(iii), FileAttributes.Normal)
             File.Delete(fils(iii))
         Next
