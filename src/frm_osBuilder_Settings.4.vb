@@ -214,8 +214,10 @@ Partial Public Class frm_osBuilder_Settings
 
         Dim path As String = dlgOpenFile.FileName
         ' Keeps the path relative to RootFolderPath by cutting the root and one separator, e.g.
-        ' root "C:\Root" and "C:\Root\sys\a.dat" give "sys\a.dat".
-        path = path.Substring(frm_osBuilder.RootFolderPath.Length + 1)
+        ' root "C:\Root" and "C:\Root\sys\a.dat" give "sys\a.dat". A file outside the root keeps
+        ' its full path.
+        Dim rootPath As String = frm_osBuilder.RootFolderPath.TrimEnd("\"c, "/"c)
+        If path.StartsWith(rootPath & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then path = path.Substring(rootPath.Length + 1)
         txtTimebombRelPath.Text = path
     End Sub
     Private Sub grdTimeBomb_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles grdTimeBomb.CellValidating
@@ -248,13 +250,17 @@ Partial Public Class frm_osBuilder_Settings
     End Sub
     Private Sub cntUtilsList_Add_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cntUtilsList_Add.Click
         Dim frm_settings_utils As New frm_osBuilder_Settings_Utility
-        If frm_settings_utils.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
+        If frm_settings_utils.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+            frm_settings_utils.Dispose()
+            Exit Sub
+        End If
         Dim lvi As New ListViewItem
         ' Name and Text both hold the command name; the executable goes in the first subitem.
         lvi.Name = frm_settings_utils.CommandName
         lvi.Text = frm_settings_utils.CommandName
         lvi.SubItems.Add(frm_settings_utils.CommandExecutable)
         utilsListView.Items.Add(lvi)
+        frm_settings_utils.Dispose()
         frm_settings_utils = Nothing
         CheckValues()
     End Sub
@@ -263,7 +269,10 @@ Partial Public Class frm_osBuilder_Settings
         ' Requires a selected item; the command name is in Text and the executable in SubItems(1).
         frm_settings_utils.CommandName = utilsListView.SelectedItems(0).Text
         frm_settings_utils.CommandExecutable = utilsListView.SelectedItems(0).SubItems(1).Text
-        If frm_settings_utils.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
+        If frm_settings_utils.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+            frm_settings_utils.Dispose()
+            Exit Sub
+        End If
         ' An edit removes the old item and appends a new one, so the edited tool moves to the end
         ' of the list. Cancel leaves the list untouched.
         utilsListView.SelectedItems(0).Remove()
@@ -272,6 +281,7 @@ Partial Public Class frm_osBuilder_Settings
         lvi.Text = frm_settings_utils.CommandName
         lvi.SubItems.Add(frm_settings_utils.CommandExecutable)
         utilsListView.Items.Add(lvi)
+        frm_settings_utils.Dispose()
         frm_settings_utils = Nothing
         CheckValues()
     End Sub
