@@ -65,6 +65,7 @@ Public Class frm_osBuilder_Settings_LModules
             ' Going through the property rebuilds the text box from the merged, sorted list.
             LowModules = mModuleList
         End If
+        mFrm.Dispose()
         mFrm = Nothing
     End Sub
 
@@ -94,6 +95,7 @@ Public Class frm_osBuilder_Settings_LModules
             mModuleList.Sort()
             LowModules = mModuleList
         End If
+        mFrm.Dispose()
         mFrm = Nothing
     End Sub
 
