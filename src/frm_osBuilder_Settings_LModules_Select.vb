@@ -62,6 +62,7 @@ Public Class frm_osBuilder_Settings_LModules_Select
             'esli visible i library
             If img.IsLibrary And img.CanBeRelocated Then
                 itm = New ListViewItem(img.Name)
+                itm.Tag = IO.Path.GetDirectoryName(pf(i))
 
                 'proverka v DSM file
                 If _osDSM IsNot Nothing Then
@@ -145,7 +146,7 @@ Public Class frm_osBuilder_Settings_LModules_Select
         Dim modulePath As String
 
         'подготовка путик модулю
-        modulePath = IO.Path.Combine(_packagePath, lvDrivers.SelectedItems(0).Text)
+        modulePath = CStr(lvDrivers.SelectedItems(0).Tag)
 
         'proverjaem ego sushestvovanie
         If Not IO.Directory.Exists(modulePath) Then
@@ -156,6 +157,7 @@ Public Class frm_osBuilder_Settings_LModules_Select
         'sosdaem and otkravaem form
         frmMInfo = New frm_moduleInfo(modulePath)
         frmMInfo.ShowDialog()
+        frmMInfo.Dispose()
 
         frmMInfo = Nothing
     End Sub
