@@ -44,10 +44,11 @@ Public Class frm_pkgsofEdit
     Dim fstream As System.IO.FileStream = System.IO.File.OpenRead(filePath)
     Dim binWriter As System.IO.BinaryReader
     binWriter = New System.IO.BinaryReader(fstream, System.Text.Encoding.Unicode)
+    Try
     ' The record count comes from the file length: 48 bytes of sof give 3 records, 60 bytes of cif
     ' give 3 records.
-    j = fstream.Length / fileItemLength    'количество элементов в файле
-    grdLeft.Rows.Add(j)
+    j = fstream.Length \ fileItemLength    'количество элементов в файле
+    If j > 0 Then grdLeft.Rows.Add(j)
     For i = 0 To j - 1
       ' The first 16 bytes of every record are the GUID in Guid(Byte()) layout, matching
       ' ToByteArray in SaveFile.
@@ -76,7 +77,9 @@ Public Class frm_pkgsofEdit
       grdLeft.Item(2, i).Style.ForeColor = Color.Red
 SetMark:
     Next
+    Finally
     binWriter.Close()
+    End Try
     binWriter = Nothing
     fstream = Nothing
 
@@ -181,6 +184,7 @@ SetMark:
       ' The changes flag is cleared only after a complete write.
       changesFlag = False
     Catch ex As Exception
+      If fstream IsNot Nothing Then fstream.Close()
       binWriter = Nothing
       fstream = Nothing
       Throw New Exception(ex.Message)
@@ -268,6 +272,10 @@ SetMark:
       sWriter.Close()
       sWriter = Nothing
     Catch ex As Exception
+      Try
+        If sWriter IsNot Nothing Then sWriter.Close()
+      Catch
+      End Try
       sWriter = Nothing
       MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
     End Try
