@@ -338,7 +338,7 @@ xL2:
             ' Если используется файл из пакета OEMXIPkernel
             If mdl_SettingsINI.Settings.PortEngine.XIPPortBuildBootHVFromOEMXIPKernelBootRgu Then
                 If _brguOEMXipKernelPath = "" OrElse IO.File.Exists(_brguOEMXipKernelPath) = False Then
-                    errResult = "Не найден файл " & _brguOEMXipKernelPath.Substring(_rootPath.Length + 1) & ". Сборка boot.hv невозможна"
+                    errResult = "Не найден файл " & _brguOEMXipKernelPath & ". Сборка boot.hv невозможна"
                     GoTo xL3
                 End If
                 ' The replacement keeps the attributes of the boot.rgu it replaces.
@@ -695,6 +695,11 @@ xL3:
 
             ' Passing 0 as the address asks for any free slot. A returned 0 means none was found.
             modBase32 = memSpace.GetSpace(sizeModule32, &H1000UI, 0)
+            If modBase32 = 0 Then
+                newMsg = "Не хватает места для модуля " & pkg.Name
+                pkg = Nothing
+                GoTo xL1
+            End If
             Dim memItem = New MemItemClass(modBase32, sizeModule32, MemObjectEnum.MODULESpace, pkg.Name)
             memSpace.AddObject(modBase32, sizeModule32, memItem)
 
@@ -1339,6 +1344,10 @@ xL1:
             ' Other kernel modules take any 4 KB aligned RAM slot for their RW data, after the
             ' nk.exe sections are in place.
             Dim rwAddr As UInt32 = ramSpace.GetSpace(rwSize, &H1000UI, 0)
+            If rwAddr = 0 Then
+                errResult = "Не хватает места в RAM - " & pkg.Name
+                GoTo xL2
+            End If
             pkg.Rebase(rwAddr, pkg.e32_rom.e32_vbase, False, mdl_SettingsINI.Settings.PortEngine.XIPPortRemoveRelocSections, &H2000000UI)
             For j As Integer = 0 To pkg.SectionsRW.Count - 1
                 Dim secNum As Integer = pkg.SectionsRW(j)
