@@ -832,7 +832,9 @@ NextFolder:
                     cMimage.RemoveRelocSection()
                     cMimage.Write("")
                 End If
+                Me.pbReloc.Value += 1
                 Me.mCount += 1
+                Me.Text = mTitle & " (" & CStr(pbReloc.Maximum - pbReloc.Value) & ")"
                 Dim sRes As String = ""
                 sRes += Me.mCount.ToString.PadLeft(4) & " " & cMimage.Name.PadRight(Me.mNameMax) & _
                                  "V=" & HexSTR(cMimage.e32_rom.e32_vbase) & " L=" & HexSTR(cMimage.e32_rom.e32_vsize)
@@ -981,6 +983,9 @@ HereAgain:
             If vBase < S0ImgfsLoBoundLow Then
                 Me.S0ImgfsLoBoundLow = vBase
             End If
+            If mdl_SettingsINI.Settings.RelocEngine.StripeRelocSection Then
+                tSize += cMimage.RelocSectionPsize
+            End If
             Try
                 ' For low modules the data base equals the code base, and the split flag is always
                 ' False.
@@ -991,9 +996,6 @@ HereAgain:
                 cMimage = Nothing
                 GoTo Finish
             End Try
-            If mdl_SettingsINI.Settings.RelocEngine.StripeRelocSection Then
-                tSize += cMimage.RelocSectionPsize
-            End If
 
             Me.pbReloc.Value += 1
             Me.mCount += 1
