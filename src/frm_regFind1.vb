@@ -5,7 +5,8 @@ Public Class frm_regFind1
   Private CurrentParameterName As String = ""
   Private CurrentParameterIndex As Integer = 0
   Private NodesArray() As TreeNode
-  Private parForm As New frm_regView1
+  Private parForm As frm_regView1
+  Private CurrentMatchIsValue As Boolean = False
 
   Sub New()
 
@@ -13,6 +14,7 @@ Public Class frm_regFind1
     InitializeComponent()
 
     ' Добавьте все инициализирующие действия после вызова InitializeComponent().
+    parForm = New frm_regView1
 
   End Sub
 
@@ -47,12 +49,12 @@ Public Class frm_regFind1
           If chkKeys.Checked AndAlso (curKey.LastNodeName.ToUpper.Contains(txtSearch.Text.ToUpper) And CurrentKeyName.ToUpper <> curKey.SimpleName.ToUpper) Then
             NodesArray = .Find(curKey.SimpleName.ToUpper, True)
             If NodesArray.Length Then
-              parForm.regTree.SelectedNode = NodesArray(0) : CurrentKeyIndex = i : CurrentKeyName = curKey.SimpleName
+              parForm.regTree.SelectedNode = NodesArray(0) : CurrentKeyIndex = i : CurrentKeyName = curKey.SimpleName : CurrentMatchIsValue = False
               Exit Sub
             End If
           End If
 
-          If chkParams.Checked Then
+          If chkParams.Checked AndAlso Not (CurrentMatchIsValue AndAlso CurrentKeyName.ToUpper = curKey.SimpleName.ToUpper) Then
             ' Moving to a different key restarts the parameter scan at index 0.
             If CurrentKeyName.ToUpper <> curKey.SimpleName.ToUpper Then
               CurrentParameterIndex = 0 : CurrentParameterName = ""
@@ -78,6 +80,7 @@ Find_Exit:
                 ' Saving the key and parameter position lets the next click resume here, while the
                 ' name check on the parameter skips this same match.
                 CurrentKeyIndex = i : CurrentKeyName = curKey.SimpleName : CurrentParameterIndex = j : CurrentParameterName = curKey.Parameter(j).Name
+                CurrentMatchIsValue = False
                 parForm.RegParamsView.Focus()
                 parForm.RegParamsView.Items(m).Focused = True
                 parForm.RegParamsView.Items(m).Selected = True
@@ -110,6 +113,7 @@ Find_Params_Exit:
                 Continue For
 Find_Value_Exit:
                 CurrentKeyIndex = i : CurrentKeyName = curKey.SimpleName : CurrentParameterIndex = j : CurrentParameterName = curKey.Parameter(j).Name
+                CurrentMatchIsValue = True
                 parForm.RegParamsView.Focus()
                 parForm.RegParamsView.Items(m).Focused = True
                 parForm.RegParamsView.Items(m).Selected = True
