@@ -93,7 +93,7 @@ Public Class frm_regViewBin
                 Next
 
                 If it_rem > 0 Then
-                    _paramValue = ParamValue & vbCrLf
+                    If it_size > 0 Then _paramValue = ParamValue & vbCrLf
 
                     _paramValue &= mdl_CommonFunctions.HexSTR(it_size * 16, 4, False).PadRight(7)
                     For j = 0 To it_rem - 1
