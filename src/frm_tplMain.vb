@@ -203,7 +203,7 @@ ExitSub:
 
         End With
 
-        If ROM1.GetRomFileSize() Then
+        If ROM1 IsNot Nothing AndAlso ROM1.GetRomFileSize() Then
             lblRomFile.Text = ROM1.GetRomFileSize()
         Else
             lblRomFile.Text = ""
@@ -537,7 +537,7 @@ WITHOUT_PP4:
 
                 ROM1.partAdd(RomPartTypes.XipCompressed, _pathXipCompr, 0)
 
-                If XIP1.IsIntelPXA270 And Not UL1.IsInvalid Then
+                If XIP1.IsIntelPXA270 AndAlso UL1 IsNot Nothing AndAlso Not UL1.IsInvalid Then
                     ' The ROM size is taken again after the compressed partition has replaced the
                     ' old one. The header is then copied into the UL file at UL1's own section
                     ' start.
@@ -712,6 +712,7 @@ MAIN_FINAL:
 UNSUCC1:
 
         bwr = Nothing
+        If RomFile IsNot Nothing Then RomFile.Close()
         RomFile = Nothing
         btnCancel.Enabled = True
 
