@@ -144,6 +144,7 @@ Module mdl_CommonFunctions
             bNewStr.Close()         'Закрываем файл
             bNewStr = Nothing       'Закрываем файл
         Catch ex As Exception
+            If bNewStr IsNot Nothing Then bNewStr.Close()
             bNewStr = Nothing
             Throw New Exception(ex.Message)
         End Try
@@ -385,6 +386,7 @@ endFill:
         Dim readBuffer(1023) As Byte, binReader As FileStream
 
         binReader = File.OpenRead(fNameStr) 'Открываем файл для вставки
+        Try
         lngBytesQty = CULng(binReader.Length) 'Определяем размер вставляемого файла
         lngCurOfst = fOffset 'Смещение для последующей записи
         srcOffset = 0UL
@@ -409,8 +411,10 @@ endFill:
             My.Application.DoEvents() 'Give a chance for the OS to do something else
         End While
         fStr.Flush()
+        Finally
         binReader.Close() 'Close the files
         binReader.Dispose()
+        End Try
     End Sub
 
     'Очищаем биты контрольной суммы образа
@@ -554,6 +558,8 @@ endFill:
             winCEVersion = strBuf
 
         Catch ex As Exception
+            If binStr IsNot Nothing Then binStr.Close()
+            If FileStr IsNot Nothing Then FileStr.Close()
             winCEVersion = ""
         End Try
 
@@ -875,7 +881,12 @@ endFill:
 
         ProcessWrapper = New Process
         ProcessWrapper.StartInfo = startInfo
-        ProcessWrapper.Start()
+        Try
+            ProcessWrapper.Start()
+        Catch
+            If AppendToLog Then stParams.Close()
+            Throw
+        End Try
 
         ' Output is drained before WaitForExit. Waiting first could block forever once the child
         ' fills the redirected pipe.
@@ -1010,6 +1021,8 @@ endFill:
             rPrams = Nothing
 
         Catch ex As Exception
+            If wParams IsNot Nothing Then wParams.Close()
+            If rPrams IsNot Nothing Then rPrams.Close()
             wParams = Nothing
             rPrams = Nothing
             Throw New Exception(ex.Message)
@@ -1056,7 +1069,7 @@ endFill:
         ' Output left over from an earlier run is deleted, so the existence check below reflects
         ' only this run.
         If File.Exists(srcFileName) Then RemoveFile(srcFileName)
-        ExitCode = ExecCmd(toolName, dstFileName, toolPath, False)
+        ExitCode = ExecCmd(toolName, ControlChars.Quote & dstFileName & ControlChars.Quote, toolPath, False)
 
         ' On failure the working copy stays in toolPath. It is removed only on success.
         If (ExitCode <> 0) Or (Not File.Exists(srcFileName)) Then
