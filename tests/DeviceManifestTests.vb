@@ -3,7 +3,7 @@ Imports System.Security.Cryptography.X509Certificates
 Namespace OsBuilder.Tests
     Public Class DeviceManifestTests
         ' Самоподписанный сертификат "CN=Test OEM" в DER, 387 байт (нечётная длина сдвигает имена на байт выравнивания)
-        Private Const CertDer As String = "MIIBfzCCASmgAwIBAgIUC0pe5R/TQPdCQ5yzHKDHFCxNK8MwDQYJKoZIhvcNAQELBQAwEzERMA8GA1UEAwwIVGVzdCBPRU0wIBcNMjYxMjE0MjEzNDEzWhgPMjEyNjExMjAyMTM0MTNaMBMxETAPBgNVBAMMCFRlc3QgT0VNMFwwDQYJKoZIhvcNAQEBBQADSwAwSAJBAM/tFaE/UAu01SUleE4VawnAstCL05nugmF8p3Ou8RD36CoRk5VhfFurCoTzI1d9ZRNf6I/WOcqLuDy/8PNhy8ECAwEAAaNTMFEwHQYDVR0OBBYEFMFud+dZF71dMMC/vSOfbFg7T5MlMB8GA1UdIwQYMBaAFMFud+dZF71dMMC/vSOfbFg7T5MlMA8GA1UdEwEB/wQFMAMBAf8wDQYJKoZIhvcNAQELBQADQQCxfuMxNdEvEyOipIt7FiObqb02uzlO68cAAsn9drlWFmFZ4JO3ipMTw2rzuh1aYSgdERUobgyhtL3IGh931pML"
+        Friend Const CertDer As String = "MIIBfzCCASmgAwIBAgIUC0pe5R/TQPdCQ5yzHKDHFCxNK8MwDQYJKoZIhvcNAQELBQAwEzERMA8GA1UEAwwIVGVzdCBPRU0wIBcNMjYxMjE0MjEzNDEzWhgPMjEyNjExMjAyMTM0MTNaMBMxETAPBgNVBAMMCFRlc3QgT0VNMFwwDQYJKoZIhvcNAQEBBQADSwAwSAJBAM/tFaE/UAu01SUleE4VawnAstCL05nugmF8p3Ou8RD36CoRk5VhfFurCoTzI1d9ZRNf6I/WOcqLuDy/8PNhy8ECAwEAAaNTMFEwHQYDVR0OBBYEFMFud+dZF71dMMC/vSOfbFg7T5MlMB8GA1UdIwQYMBaAFMFud+dZF71dMMC/vSOfbFg7T5MlMA8GA1UdEwEB/wQFMAMBAf8wDQYJKoZIhvcNAQELBQADQQCxfuMxNdEvEyOipIt7FiObqb02uzlO68cAAsn9drlWFmFZ4JO3ipMTw2rzuh1aYSgdERUobgyhtL3IGh931pML"
 
         ' Манифест с файлами, зависимостью, shadow и сертификатом, записанный в dir
         Private Shared Function WriteSample(ByVal dir As String) As Global.OsBuilder.DeviceManifest
@@ -99,7 +99,11 @@ Namespace OsBuilder.Tests
             Directory.CreateDirectory(pkgDir)
             Dim m = WriteSample(pkgDir)
             Dim opt As New Global.OsBuilder.DeviceManifestOption(m.GuidPackage.ToString, "Pkg", "Apps", True)
+            opt.Tip = "tip"
             opt.Write(Path.Combine(pkgDir, "option.xml"))
+            ' Элементы без пробелов между ними читаются так же
+            Dim xml As String = File.ReadAllText(Path.Combine(pkgDir, "option.xml"))
+            File.WriteAllText(Path.Combine(pkgDir, "option.xml"), Text.RegularExpressions.Regex.Replace(xml, ">\s+<", "><"), Text.Encoding.Unicode)
 
             Dim p = Global.OsBuilder.DevicePackage.Read(m.FileName, root, False)
             Assert.Equal(pkgDir, p.FullPath)
@@ -110,6 +114,7 @@ Namespace OsBuilder.Tests
 
             p = Global.OsBuilder.DevicePackage.Read(m.FileName, root, True)
             Assert.True(p.Options.Checked)
+            Assert.Equal("tip", p.Options.Tip)
             Assert.Equal("APPS\PKG", p.LogicalName)
 
             File.WriteAllBytes(m.FileName, New Byte(9) {})

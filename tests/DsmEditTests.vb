@@ -46,5 +46,31 @@ Namespace OsBuilder.Tests
                 Assert.True(ok)
             End Using
         End Sub
+
+        ' Два выбранных сертификата удаляются оба; GUID в фигурных скобках вставляется без них
+        <Fact>
+        Public Sub DeletingSelectedCertificatesAndPastingBracedGuid()
+            Dim dir As String = SampleKitchen.NewFolder()
+            Dim m As New Global.OsBuilder.DeviceManifest("Pkg") With {.GuidPackage = Guid.NewGuid()}
+            For Each der As String In {DeviceManifestTests.CertDer, SampleKitchen.OemCer}
+                m.AddCertificate(New Security.Cryptography.X509Certificates.X509Certificate(Convert.FromBase64String(der)))
+            Next
+            m.Write(dir)
+            Using f As New Global.OsBuilder.frm_dsmEdit()
+                f.Show()
+                f.OpenDsm(m.FileName)
+                ' Список выбирается только на показанной вкладке
+                CType(f.certListView.Parent.Parent, Windows.Forms.TabControl).SelectedTab = CType(f.certListView.Parent, Windows.Forms.TabPage)
+                For Each item As Windows.Forms.ListViewItem In f.certListView.Items
+                    item.Selected = True
+                Next
+                f.cnt_Certs_Del.PerformClick()
+                Assert.Equal(0, f.dmData.Certificates.Count)
+
+                Dim g As Guid = Guid.NewGuid()
+                f.txtPkgGuid.Text = "{" & g.ToString & "}"
+                Assert.Equal(g.ToString, f.txtPkgGuid.Text)
+            End Using
+        End Sub
     End Class
 End Namespace

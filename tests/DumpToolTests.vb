@@ -40,6 +40,10 @@ Namespace OsBuilder.Tests
         <Fact>
         Public Sub DumpSplitIntoPackagesGivesSysAndOemFolders()
             Dim dump As String = WriteFlatDump(SampleKitchen.Write(SampleKitchen.NewFolder()))
+            ' Неполная запись в конце packages.sof пропускается
+            Using sof As FileStream = File.Open(Path.Combine(dump, "packages.sof"), FileMode.Append)
+                sof.Write(New Byte(9) {}, 0, 10)
+            End Using
             Dim fd As New Global.OsBuilder.FlatDump
             fd.ReadFlatDump(dump, True, True, "", False, True)
             Assert.Equal("", fd.Warnings)

@@ -22,8 +22,8 @@ Namespace OsBuilder.Tests
         End Function
 
         ' Пока идёт действие, отвечает на модальные окна: MessageBox - ответом answer, выбор файла - своей кнопкой
-        ' (имя файла задано заранее), другое окно - действием onForm. Возвращает заголовки окон MessageBox
-        Friend Shared Function Answering(ByVal answer As DialogResult, ByVal action As Action, Optional ByVal onForm As Action(Of Form) = Nothing) As List(Of String)
+        ' (имя файла задано заранее или fileName), другое окно - действием onForm. Возвращает заголовки окон MessageBox
+        Friend Shared Function Answering(ByVal answer As DialogResult, ByVal action As Action, Optional ByVal onForm As Action(Of Form) = Nothing, Optional ByVal fileName As String = Nothing) As List(Of String)
             Dim seen As New List(Of String)
             Dim done As New List(Of Form)
             Using t As New Timer With {.Interval = 100}
@@ -32,7 +32,9 @@ Namespace OsBuilder.Tests
                                            done.Add(o)
                                            Select Case o.GetType().Name
                                                Case "MessageBoxForm" : seen.Add(o.Text) : o.DialogResult = answer
-                                               Case "DialogForm" : CType(o.AcceptButton, Button).PerformClick()
+                                               Case "DialogForm"
+                                                   If fileName IsNot Nothing Then o.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                                                   CType(o.AcceptButton, Button).PerformClick()
                                                Case Else : If onForm IsNot Nothing Then onForm(o)
                                            End Select
                                        Next
@@ -75,6 +77,12 @@ Namespace OsBuilder.Tests
         <Fact>
         Public Sub BuildOfSampleKitchenGivesNb0WithHivesAndSofInDump()
             Dim root As String = SampleKitchen.Write(SampleKitchen.NewFolder())
+            ' packages.sof повторяет OEM_Apps и EXT_Tool, а в packages.cif нет EXT_Tool
+            Dim meta As String = Path.Combine(root, "SYS", "Metadata")
+            Dim sof As Byte() = File.ReadAllBytes(Path.Combine(meta, "packages.sof"))
+            File.WriteAllBytes(Path.Combine(meta, "packages.sof"), sof.Concat(sof.Skip(sof.Length - 32)).ToArray())
+            Dim cif As Byte() = File.ReadAllBytes(Path.Combine(meta, "packages.cif"))
+            File.WriteAllBytes(Path.Combine(meta, "packages.cif"), cif.Take(cif.Length - 20).ToArray())
             Dim f = OpenKitchen(root)
             ' Встроенная сборка ROM; окна переадресации, объединения и ROM закрываются сами
             With Global.OsBuilder.mdl_SettingsINI.Settings.OsBuilder

@@ -101,5 +101,19 @@ Namespace OsBuilder.Tests
             Assert.True(CType(KitchenTests.Ctl(f, "PkgTreeView"), TreeView).Enabled)
             f.Dispose()
         End Sub
+
+        ' Редактор OEM.cer: после добавления сертификата удаляется выделенный (добавленный), а не первый
+        <Fact>
+        Public Sub CertificateEditorDeletesTheAddedCertificate()
+            Dim root As String = SampleKitchen.Write(SampleKitchen.NewFolder())
+            Dim added As String = Path.Combine(root, "added.cer")
+            File.WriteAllBytes(added, Convert.FromBase64String(DeviceManifestTests.CertDer))
+            Using f As New Global.OsBuilder.frm_defcertsEdit(Path.Combine(root, "OEM", "OEM.cer"), False, Nothing)
+                f.Show()
+                KitchenTests.Answering(DialogResult.OK, Sub() f.mnu_CertAdd.PerformClick(), fileName:=added)
+                f.mnu_CertDel.PerformClick()
+                Assert.Equal("CN=OEM", CStr(f.grdCerts.Rows.Cast(Of DataGridViewRow).Single().Cells(0).Value))
+            End Using
+        End Sub
     End Class
 End Namespace

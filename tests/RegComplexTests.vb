@@ -89,5 +89,25 @@ Namespace OsBuilder.Tests
                 Next
             End Using
         End Sub
+
+        ' Поиск по именам и значениям: повторный поиск переходит к следующему совпадению значения
+        <Fact>
+        Public Sub FindInNamesAndValuesMovesToNextValue()
+            Dim rc As New Global.OsBuilder.RegComplex
+            rc.Import(WriteRgu(SampleKitchen.NewFolder(), "Pkg", "a.rgu", "[HKEY_LOCAL_MACHINE\Test]", """A""=""foo""", """B""=""foo"""))
+            Using f As New Global.OsBuilder.frm_regView1(rc) With {.ShowAllRegKeys = True}
+                f.Show()
+                f.mnu_edit_find.PerformClick()
+                Dim find = CType(f.OwnedForms.Single(), Global.OsBuilder.frm_regFind1)
+                find.chkKeys.Checked = False : find.chkParams.Checked = True : find.chkValues.Checked = True
+                find.txtSearch.Text = "foo"
+                Dim found As New List(Of String)
+                For i As Integer = 1 To 2
+                    find.btnSearch.PerformClick()
+                    found.Add(f.RegParamsView.SelectedItems(0).Text)
+                Next
+                Assert.Equal({"A", "B"}, found.ToArray())
+            End Using
+        End Sub
     End Class
 End Namespace

@@ -18,7 +18,7 @@ Namespace OsBuilder.Tests
         Public Shared ReadOnly GuidExtTool As New Guid("33333333-0000-0000-0000-000000000001")
 
         ' Самоподписанный сертификат CN=OEM (DER) для OEM\OEM.cer: сборка добавляет его в манифесты
-        Private Const OemCer As String =
+        Friend Const OemCer As String =
             "MIIBdDCCARmgAwIBAgIUekzIjMPkSljmhjece8KALPeAmiIwCgYIKoZIzj0EAwIwDjEMMAoGA1UEAwwDT0VNMCAXDTI2MTIxNDIx" &
             "NTMxNVoYDzIxMjYxMTIwMjE1MzE1WjAOMQwwCgYDVQQDDANPRU0wWTATBgcqhkjOPQIBBggqhkjOPQMBBwNCAASE9CdYkh0Nzt6u" &
             "8z2E13+ksnrfzn1xMHZKm9iLvKOWIq56uBmTx9zu4Bu9BDPVE4TCZOjGED3MKfxWmw4Fx1QRo1MwUTAdBgNVHQ4EFgQUR8LTyL56" &
