@@ -68,7 +68,7 @@ Friend Class ImgfsClass
     ''' Holds the file length captured by Read, as a decimal string. The setter throws on text that
     ''' CLng cannot convert.
     ''' </summary>
-    Public Property OriginalFilePath() As String
+    Public Property OriginalFileLength() As String
         Get
             Return CStr(_originalFileLength)
         End Get

@@ -270,8 +270,8 @@ Class frm_moduleInfo
     Private Sub btnRelocTable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRelocTable.Click
         ' Relocation info is read again on every click, before RelocTable is passed to the dialog.
         mImage.ReadRelocInfo()
-        Dim FrmModuleIfoRelocTable As New frm_moduleInfo_RelocTable(mImage.RelocTable)
-        FrmModuleIfoRelocTable.ShowDialog()
+        Dim FrmModuleInfoRelocTable As New frm_moduleInfo_RelocTable(mImage.RelocTable)
+        FrmModuleInfoRelocTable.ShowDialog()
     End Sub
 
     Private Sub btnRelocModule_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRelocModule.Click

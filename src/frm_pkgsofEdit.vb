@@ -42,8 +42,8 @@ Public Class frm_pkgsofEdit
       grdLeft.Columns(2).Visible = True
     End If
     Dim fstream As System.IO.FileStream = System.IO.File.OpenRead(filePath)
-    Dim binWriter As System.IO.BinaryReader
-    binWriter = New System.IO.BinaryReader(fstream, System.Text.Encoding.Unicode)
+    Dim binReader As System.IO.BinaryReader
+    binReader = New System.IO.BinaryReader(fstream, System.Text.Encoding.Unicode)
     Try
     ' The record count comes from the file length: 48 bytes of sof give 3 records, 60 bytes of cif
     ' give 3 records.
@@ -52,13 +52,13 @@ Public Class frm_pkgsofEdit
     For i = 0 To j - 1
       ' The first 16 bytes of every record are the GUID in Guid(Byte()) layout, matching
       ' ToByteArray in SaveFile.
-      binWriter.Read(buffer, 0, 16)
+      binReader.Read(buffer, 0, 16)
       currentGuid = New System.Guid(buffer)
       lstInFile.Add(currentGuid)
       grdLeft.Item(0, i).Value = currentGuid.ToString
       If Not sofFlag Then
         ' For cif the 4 bytes after the GUID are a UInt32 weight, read little-endian.
-        grdLeft.Item(2, i).Value = binWriter.ReadUInt32
+        grdLeft.Item(2, i).Value = binReader.ReadUInt32
       End If
       For Each obj As DevicePackage In allPkg.Values
         If obj.GuidPackage = currentGuid Then
@@ -78,9 +78,9 @@ Public Class frm_pkgsofEdit
 SetMark:
     Next
     Finally
-    binWriter.Close()
+    binReader.Close()
     End Try
-    binWriter = Nothing
+    binReader = Nothing
     fstream = Nothing
 
     'fill grdRight (others)

@@ -987,7 +987,7 @@ endFill:
         ' Copies inputFile to outputFile, both UTF-16. On every line that contains "syslang" or
         ' "curlang" in any case, the text after the first ":" is replaced. Only one leading zero
         ' is dropped from lngId: "0409" is written as "409" and "00409" as "0409".
-        Dim hexVal As String = lngId, rPrams As StreamReader, wParams As StreamWriter,
+        Dim hexVal As String = lngId, rParams As StreamReader, wParams As StreamWriter,
             strBuf As String = "", lngIdStr As String
 
         lngIdStr = hexVal
@@ -995,13 +995,13 @@ endFill:
         If lngIdStr.StartsWith("0") Then lngIdStr = lngIdStr.Substring(1)
 
         Try
-            rPrams = New StreamReader(inputFile, System.Text.Encoding.Unicode)
+            rParams = New StreamReader(inputFile, System.Text.Encoding.Unicode)
             ' outputFile is deleted while inputFile is already open, so the two must be different
             ' files.
             If File.Exists(outputFile) Then RemoveFile(outputFile)
             wParams = New StreamWriter(outputFile, False, System.Text.Encoding.Unicode)
 
-            strBuf = rPrams.ReadLine 'Читаем первую строку
+            strBuf = rParams.ReadLine 'Читаем первую строку
 
             Do
                 If strBuf.ToLower.Contains("syslang") Or strBuf.ToLower.Contains("curlang") Then
@@ -1010,21 +1010,21 @@ endFill:
                 Else
                     wParams.WriteLine(strBuf)
                 End If
-                strBuf = rPrams.ReadLine
+                strBuf = rParams.ReadLine
                 If strBuf Is Nothing Then Exit Do
             Loop
 
             wParams.Flush()
             wParams.Close()
-            rPrams.Close()
+            rParams.Close()
             wParams = Nothing
-            rPrams = Nothing
+            rParams = Nothing
 
         Catch ex As Exception
             If wParams IsNot Nothing Then wParams.Close()
-            If rPrams IsNot Nothing Then rPrams.Close()
+            If rParams IsNot Nothing Then rParams.Close()
             wParams = Nothing
-            rPrams = Nothing
+            rParams = Nothing
             Throw New Exception(ex.Message)
         End Try
     End Sub

@@ -33,7 +33,7 @@ Namespace OsBuilder.Tests
             Assert.Equal(0, ImgfsClass.BuildImgfsFromDump(dir, tools))
             Dim built As ImgfsClass = ImgfsClass.Read(Path.Combine(dir, "imgfs_new.bin"))
             Assert.Equal("LZX", built.CompressionType)
-            Assert.Equal(0L, CLng(built.OriginalFilePath) Mod 4096)
+            Assert.Equal(0L, CLng(built.OriginalFileLength) Mod 4096)
 
             Directory.Move(Path.Combine(dir, "Dump"), Path.Combine(dir, "Dump.old"))
             File.Copy(Path.Combine(dir, "imgfs_new.bin"), Path.Combine(dir, "imgfs.bin"), True)
