@@ -130,14 +130,13 @@ Partial Public Class frm_osBuilder
         My.Computer.FileSystem.CurrentDirectory = NB0Dir
         dumpStatus = mdl_CommonFunctions.Execute(Path.Combine(toolPath, "ImgfsToDump.exe"), "imgfs.bin", NB0Dir, True, "Imgfs.log")
         MsgBox(dumpStatus)
+        My.Computer.FileSystem.CurrentDirectory = currDirdumpTool
         If dumpStatus <> 0 Then
             txtLog.AppendText("Ошибка " & dumpStatus & vbCrLf)
-            My.Computer.FileSystem.CurrentDirectory = currDirdumpTool
             Exit Sub
         End If
 
         txtLog.AppendText("Ok" & vbCrLf)
-        My.Computer.FileSystem.CurrentDirectory = currDirdumpTool
 
         'Вывод листинга образа в программу
         OpenFlatDump(Path.Combine(NB0Dir, "Dump"))

@@ -250,10 +250,7 @@ Partial Public Class frm_osBuilder_Settings
     End Sub
     Private Sub cntUtilsList_Add_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cntUtilsList_Add.Click
         Dim frm_settings_utils As New frm_osBuilder_Settings_Utility
-        If frm_settings_utils.ShowDialog = Windows.Forms.DialogResult.Cancel Then
-            frm_settings_utils.Dispose()
-            Exit Sub
-        End If
+        If frm_settings_utils.ShowDialog = Windows.Forms.DialogResult.Cancel Then frm_settings_utils.Dispose() : Exit Sub
         Dim lvi As New ListViewItem
         ' Name and Text both hold the command name; the executable goes in the first subitem.
         lvi.Name = frm_settings_utils.CommandName
@@ -269,10 +266,7 @@ Partial Public Class frm_osBuilder_Settings
         ' Requires a selected item; the command name is in Text and the executable in SubItems(1).
         frm_settings_utils.CommandName = utilsListView.SelectedItems(0).Text
         frm_settings_utils.CommandExecutable = utilsListView.SelectedItems(0).SubItems(1).Text
-        If frm_settings_utils.ShowDialog = Windows.Forms.DialogResult.Cancel Then
-            frm_settings_utils.Dispose()
-            Exit Sub
-        End If
+        If frm_settings_utils.ShowDialog = Windows.Forms.DialogResult.Cancel Then frm_settings_utils.Dispose() : Exit Sub
         ' An edit removes the old item and appends a new one, so the edited tool moves to the end
         ' of the list. Cancel leaves the list untouched.
         utilsListView.SelectedItems(0).Remove()
