@@ -481,8 +481,8 @@ Partial Public Class DeviceManifest
                 certItem = New X509Certificate(certData)
                 CertCollection.Add(certItem)
                 ' Advancing by the imported certificate's raw length moves i to where the next
-                ' certificate begins.
-                i = i + CType(certItem.GetRawCertData.Length, UInt32)
+                ' certificate begins. A base64 file (not DER, which starts with &H30) is read whole.
+                i = i + CType(If(certData(0) = &H30, certItem.GetRawCertData.Length, certData.Length), UInt32)
                 certItem = Nothing
             End While
 

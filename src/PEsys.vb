@@ -892,6 +892,8 @@ V1:
 
         _newimagerelocinfo_path = IO.Path.Combine(_destpath, "imageinfo.txt")
         Try
+            ' A module read without ReadSections has no section data; its files are left as they are.
+            If _sections.Count < _e32rom.e32_objcnt Then Throw New PEmoduleException("Нет данных секций модуля " & Me.Name, PEmoduleExceptionCodesEnum.HeaderSectionsDataIsInvalid)
             _varformattype = File.Exists(_newimagerelocinfo_path)
 
             _imgfi = IO.Path.Combine(_destpath, "imageinfo.bin")
@@ -931,8 +933,7 @@ V1:
             For _i = 0 To _e32rom.e32_objcnt - 1
                 _imgfi = "S" & _i.ToString.PadLeft(3, "0"c)
                 _imgfi = Path.Combine(_destpath, _imgfi)
-                ' Needs section data for every section, and a module read without ReadSections
-                ' has none.
+                ' Section data for every section was checked above.
                 File.WriteAllBytes(_imgfi, Me.Section(_i))
             Next
 

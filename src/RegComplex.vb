@@ -61,8 +61,8 @@ Public Class RegComplex
     End Sub
 
     ''' <summary>
-    ''' Removes the key with this name and all its subkeys. Removed keys go to DelCollection;
-    ''' SortedList.Add throws if the same name is already there.
+    ''' Removes the key with this name and all its subkeys. Removed keys go to DelCollection,
+    ''' replacing a key of the same name removed before.
     ''' </summary>
     Public Sub RemoveKey(ByVal name As String)
         Dim rKeyName As String = name.ToUpper
@@ -70,7 +70,7 @@ Public Class RegComplex
         Do Until i >= Me.RegCollection.Count
             If (Me.RegCollection.GetKey(i).ToString & "\").StartsWith(rKeyName & "\") Then
                 Dim rKey As RegKey = Me.RegCollection(Me.RegCollection.GetKey(i))
-                Me.DelCollection.Add(rKey.SimpleName, rKey)
+                Me.DelCollection(rKey.SimpleName) = rKey
                 ' i is not advanced, because RemoveAt shifts the next key into this index.
                 Me.RegCollection.RemoveAt(i)
             Else
@@ -397,11 +397,13 @@ WrongLine:
     ''' <summary>
     ''' Builds the key path from nested type attributes joined by "\". Example: type="HKLM\Software"
     ''' containing type="App" gives [HKEY_LOCAL_MACHINE\Software\App]. Returns at the end element
-    ''' with the same name and depth.
+    ''' with the same name and depth. Child keys are returned after the parameters, so a parm
+    ''' that follows a child characteristic stays under its own key.
     ''' </summary>
     Private Function ReadRegistryNode(ByRef xRdr As XmlReader, ByVal nName As String, ByVal nLevel As Integer, Optional ByVal knName As String = "") As String
         Dim keyName As String = knName
         Dim keyString As String = ""
+        Dim childString As String = ""
         While True
             If (xRdr.NodeType = XmlNodeType.Comment) Then
                 xRdr.Read()
@@ -427,13 +429,13 @@ WrongLine:
                     If xRdr.Name = "nocharacteristic" Then
                         newKeyName = "-" + newKeyName
                     End If
-                    keyString &= newKeyName & vbNewLine
+                    childString &= newKeyName & vbNewLine
                     If xRdr.IsEmptyElement Then
                         ' The path is reset after each child so that sibling keys do not
                         ' accumulate.
                         keyName = knName
                     Else
-                        keyString &= ReadRegistryNode(xRdr, xRdr.Name, xRdr.Depth, keyName) & vbNewLine
+                        childString &= ReadRegistryNode(xRdr, xRdr.Name, xRdr.Depth, keyName) & vbNewLine
                         keyName = knName
                     End If
                 End If
@@ -445,7 +447,7 @@ WrongLine:
                 End If
             End If
         End While
-        Return keyString
+        Return keyString & childString
     End Function
 
     Private Function ConvertKeyName(ByVal keyName As String) As String

@@ -270,8 +270,8 @@ Public Class frm_defcertsEdit
                 io.Read(cbuff, 0, cbuff.Length)
                 reg_cert = New X509Certificate(cbuff)
                 regCerts.Add(reg_cert)
-                'Перенос указателя на следующий сертификат
-                seekptr += reg_cert.GetRawCertData.Length
+                'Перенос указателя на следующий сертификат; файл в base64 (не DER, начинающийся с &H30) читается целиком
+                seekptr += If(cbuff(0) = &H30, reg_cert.GetRawCertData.Length, cbuff.Length)
                 reg_cert = Nothing
                 dlgResult += 1
             End While

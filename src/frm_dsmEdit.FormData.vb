@@ -391,6 +391,9 @@ AfterAddShName:
                         'построение dsm
                         If Not CheckFields() Then e.Cancel = True : Exit Sub
                         SaveDsm(DSMFullPath)
+                    Else
+                        ' Новый dsm сохраняется через "Сохранить как"; отказ оставляет форму открытой
+                        mnu_file_Save_As_Click(sender, e) : e.Cancel = _changesFlag
                     End If
                     ' Если dsm уже был построен, по запросу пользователя пробуем сохранить
                 Case MsgBoxResult.Cancel
@@ -466,7 +469,9 @@ nextFILE:
     End Sub
     Private Sub mnu_file_Save_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
      Handles mnu_file_Save.Click
-        ' Nothing is written unless the fields pass CheckFields.
+        ' Nothing is written unless the fields pass CheckFields. A new manifest without a file
+        ' goes through Save As.
+        If DSMFullPath = "" Then mnu_file_Save_As_Click(sender, e) : Exit Sub
         If Not CheckFields() Then Exit Sub
         SaveDsm(DSMFullPath)
     End Sub

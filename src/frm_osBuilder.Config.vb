@@ -70,12 +70,12 @@ Partial Public Class frm_osBuilder
             If Settings.DumpTool.DisplayGuid Then tmpStr = pkgManifest.GuidPackage.ToString & "  " & tmpStr
             tmpStr = tmpStr.PadRight(tMax + 1)
             ' The SYS\ and OEM\ prefixes keep system and OEM packages apart in the sorted list,
-            ' and OEM entries sort first. Two manifests of the same kind with the same name would
-            ' make SortedList.Add throw.
+            ' and OEM entries sort first. Two manifests of the same kind with the same name, as from a
+            ' GUID listed twice in packages.sof, give one row.
             If pkgManifest.IsSysPackage Then
-                sList.Add("SYS\" & pkgManifest.Name, tmpStr)
+                sList("SYS\" & pkgManifest.Name) = tmpStr
             Else
-                sList.Add("OEM\" & pkgManifest.Name, tmpStr)
+                sList("OEM\" & pkgManifest.Name) = tmpStr
             End If
         Next
 

@@ -248,8 +248,8 @@ lbl_Return:
             ' During copying only ticked rows are shown; lbl_Cancel shows them all again.
             grdBuilds.Rows(i).Visible = grdBuilds.Item(0, i).Value
         Next
-        btnOk.Enabled = True
-        btnCancel.Enabled = True
+        btnOk.Enabled = False
+        btnCancel.Enabled = False
 
         ' Переводим все в режим ожидания
         Me.Cursor = Cursors.WaitCursor

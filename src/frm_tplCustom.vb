@@ -400,17 +400,22 @@ Public Class frm_tplCustom
             GoTo 1
         End If
 
-        ROM1.ExtractImgfs(_pathImgfsOld, True)
-        IMGFS1 = ImgfsClass.Read(_pathImgfsOld)
-        cmbImgfsCompression.SelectedIndex = cmbImgfsCompression.Items.IndexOf(IMGFS1.CompressionType)
-        i = ROM1.FlashRegionIndex(1)
-        ' The new IMGFS is built from the dump, using the bytes per block of the flash region
-        ' returned for index 1.
-        ImgfsClass.BuildImgfsFromDump(_pathTempTpl, My.Forms.frm_osBuilder.ToolsFolderPath, CInt(ROM1.FlashRegionBytesPerBlock(i)), 0, False)
-        System.IO.File.Delete(_pathImgfsOld)
-        System.IO.Directory.Delete(System.IO.Path.Combine(_pathTempTpl, "Dump"))
-        If System.IO.File.Exists(System.IO.Path.Combine(_pathTempTpl, "Imgfs.log")) Then System.IO.File.Delete(System.IO.Path.Combine(_pathTempTpl, "Imgfs.log"))
-        IMGFS2 = ImgfsClass.Read(_pathImgfsNew)
+        Try
+            ROM1.ExtractImgfs(_pathImgfsOld, True)
+            IMGFS1 = ImgfsClass.Read(_pathImgfsOld)
+            cmbImgfsCompression.SelectedIndex = cmbImgfsCompression.Items.IndexOf(IMGFS1.CompressionType)
+            i = ROM1.FlashRegionIndex(1)
+            ' The new IMGFS is built from the dump, using the bytes per block of the flash region
+            ' returned for index 1.
+            ImgfsClass.BuildImgfsFromDump(_pathTempTpl, My.Forms.frm_osBuilder.ToolsFolderPath, CInt(ROM1.FlashRegionBytesPerBlock(i)), 0, False)
+            System.IO.File.Delete(_pathImgfsOld)
+            System.IO.Directory.Delete(System.IO.Path.Combine(_pathTempTpl, "Dump"))
+            If System.IO.File.Exists(System.IO.Path.Combine(_pathTempTpl, "Imgfs.log")) Then System.IO.File.Delete(System.IO.Path.Combine(_pathTempTpl, "Imgfs.log"))
+            IMGFS2 = ImgfsClass.Read(_pathImgfsNew)
+        Catch ex As Exception
+            msg = ex.Message
+            GoTo 1
+        End Try
         txtRomFilePath.Text = fname
 
         RebuildRom()
@@ -591,6 +596,7 @@ err1:
 
         XIP1 = XipClass.Read(_pathXipUncompr)
         IMGFS1 = ImgfsClass.Read(_pathImgfsNew)
+        IMGFS2 = ImgfsClass.Read(_pathImgfsNew)
         ROM1.partAdd(&H25, _pathImgfsNew, 0)
 
         If _pathUl <> "" Then

@@ -3,6 +3,7 @@ Imports System.Security.Cryptography.X509Certificates
 Namespace OsBuilder.Tests
     Public Class DeviceManifestTests
         ' Самоподписанный сертификат "CN=Test OEM" в DER, 387 байт (нечётная длина сдвигает имена на байт выравнивания)
+        Friend Shared ReadOnly Property CertPem As String = "-----BEGIN CERTIFICATE-----" & vbLf & CertDer & vbLf & "-----END CERTIFICATE-----" & vbLf
         Friend Const CertDer As String = "MIIBfzCCASmgAwIBAgIUC0pe5R/TQPdCQ5yzHKDHFCxNK8MwDQYJKoZIhvcNAQELBQAwEzERMA8GA1UEAwwIVGVzdCBPRU0wIBcNMjYxMjE0MjEzNDEzWhgPMjEyNjExMjAyMTM0MTNaMBMxETAPBgNVBAMMCFRlc3QgT0VNMFwwDQYJKoZIhvcNAQEBBQADSwAwSAJBAM/tFaE/UAu01SUleE4VawnAstCL05nugmF8p3Ou8RD36CoRk5VhfFurCoTzI1d9ZRNf6I/WOcqLuDy/8PNhy8ECAwEAAaNTMFEwHQYDVR0OBBYEFMFud+dZF71dMMC/vSOfbFg7T5MlMB8GA1UdIwQYMBaAFMFud+dZF71dMMC/vSOfbFg7T5MlMA8GA1UdEwEB/wQFMAMBAf8wDQYJKoZIhvcNAQELBQADQQCxfuMxNdEvEyOipIt7FiObqb02uzlO68cAAsn9drlWFmFZ4JO3ipMTw2rzuh1aYSgdERUobgyhtL3IGh931pML"
 
         ' Манифест с файлами, зависимостью, shadow и сертификатом, записанный в dir
@@ -90,6 +91,11 @@ Namespace OsBuilder.Tests
             Dim m As New Global.OsBuilder.DeviceManifest("Pkg")
             m.AddCertificateFromFile(cer)
             Assert.Equal("CN=Test OEM", m.Certificates(0).Subject)
+            ' Тот же сертификат в base64 (PEM) добавляется целиком
+            File.WriteAllText(cer, CertPem)
+            Dim pem As New Global.OsBuilder.DeviceManifest("Pkg")
+            pem.AddCertificateFromFile(cer)
+            Assert.Equal("CN=Test OEM", pem.Certificates.Cast(Of X509Certificate).Single().Subject)
         End Sub
 
         <Fact>

@@ -47,6 +47,21 @@ Namespace OsBuilder.Tests
             End Using
         End Sub
 
+        ' Новый манифест без файла: "Сохранить" и закрытие с ответом "Да" сохраняют его через "Сохранить как"
+        <Fact>
+        Public Sub NewManifestIsSavedThroughSaveAs()
+            Dim dir As String = SampleKitchen.NewFolder()
+            Using f As New Global.OsBuilder.frm_dsmEdit()
+                f.Show()
+                f.mnu_file_New.PerformClick()
+                KitchenTests.Answering(Windows.Forms.DialogResult.OK, Sub() f.mnu_file_Save.PerformClick(), fileName:=Path.Combine(dir, "saved.dsm"))
+                Assert.True(File.Exists(Path.Combine(dir, "saved.dsm")))
+                f.txtPkgVerMajor.Text = "2"
+                KitchenTests.Answering(Windows.Forms.DialogResult.Yes, Sub() f.Close(), fileName:=Path.Combine(dir, "closed.dsm"))
+                Assert.Equal(2, Global.OsBuilder.DeviceManifest.Read(Path.Combine(dir, "closed.dsm")).Version.Major)
+            End Using
+        End Sub
+
         ' Два выбранных сертификата удаляются оба; GUID в фигурных скобках вставляется без них
         <Fact>
         Public Sub DeletingSelectedCertificatesAndPastingBracedGuid()

@@ -57,5 +57,19 @@ Namespace OsBuilder.Tests
             Assert.True(File.Exists(Path.Combine(dump, "OEM", "OEM_Drivers", "option.xml")))
             Assert.True(File.Exists(Path.Combine(dump, "OEM", "OEM.cer")))
         End Sub
+
+        ' Открытие папки дампа в режиме Dump Tool: GUID, дважды записанный в packages.sof, даёт одну строку пакета
+        <Fact>
+        Public Sub OpeningDumpWithGuidListedTwiceListsPackageOnce()
+            Dim kitchen As String = SampleKitchen.Write(SampleKitchen.NewFolder())
+            Dim dump As String = WriteFlatDump(kitchen)
+            Dim sof As String = Path.Combine(dump, "packages.sof")
+            File.WriteAllBytes(sof, File.ReadAllBytes(sof).Concat(File.ReadAllBytes(sof).Take(16)).ToArray())
+            Dim f = KitchenTests.OpenKitchen(kitchen)
+            f.GetType().GetMethod("OpenFlatDump", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {dump})
+            Dim log As String = KitchenTests.Ctl(f, "txtLog").Text
+            f.Dispose()
+            Assert.Single(Split(log, vbCrLf).Where(Function(l) l.EndsWith("SYS\Metadata")))
+        End Sub
     End Class
 End Namespace

@@ -65,5 +65,22 @@ Namespace OsBuilder.Tests
                 Assert.InRange(f.gbOptions.Top - 4 - g.Height, 0, g.RowTemplate.Height - 1)
             End Using
         End Sub
+
+        ' Port SYS: while the packages are copied, Start and Cancel can't be pressed again
+        <Fact>
+        Public Sub PortSysButtonsAreOffWhileCopying()
+            Dim root As String = SampleKitchen.Write(SampleKitchen.NewFolder())
+            Dim newSys As String = Path.Combine(root, "SYS_NEW")
+            My.Computer.FileSystem.CopyDirectory(Path.Combine(root, "SYS"), newSys)
+            Using f As New Global.OsBuilder.frm_portSys With {.OldSysPath = Path.Combine(root, "SYS"), .NewSysPath = newSys}
+                f.Show()
+                Application.DoEvents()
+                Dim pressable As New List(Of Boolean)
+                AddHandler f.grdBuilds.CurrentCellChanged, Sub() pressable.Add(f.btnOk.Enabled Or f.btnCancel.Enabled)
+                KitchenTests.Answering(DialogResult.OK, Sub() f.btnOk.PerformClick())
+                Assert.NotEmpty(pressable)
+                Assert.DoesNotContain(True, pressable)
+            End Using
+        End Sub
     End Class
 End Namespace

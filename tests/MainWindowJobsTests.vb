@@ -113,6 +113,10 @@ Namespace OsBuilder.Tests
                 KitchenTests.Answering(DialogResult.OK, Sub() f.mnu_CertAdd.PerformClick(), fileName:=added)
                 f.mnu_CertDel.PerformClick()
                 Assert.Equal("CN=OEM", CStr(f.grdCerts.Rows.Cast(Of DataGridViewRow).Single().Cells(0).Value))
+                ' Файл сертификата в base64 (PEM) добавляется
+                File.WriteAllText(added, DeviceManifestTests.CertPem)
+                Assert.Empty(KitchenTests.Answering(DialogResult.OK, Sub() f.mnu_CertAdd.PerformClick(), fileName:=added))
+                Assert.Equal(2, f.grdCerts.Rows.Count)
             End Using
         End Sub
     End Class

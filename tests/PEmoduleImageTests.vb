@@ -14,6 +14,10 @@ Namespace OsBuilder.Tests
             img.Write()
             Assert.Equal(before, File.ReadAllBytes(Path.Combine(dir, "imageinfo.bin")))
             Assert.Equal(&H200L, New FileInfo(Path.Combine(dir, "S000")).Length)
+            ' Модуль, прочитанный без секций, не записывается, и его файлы остаются
+            Assert.ThrowsAny(Of Exception)(Sub() Global.OsBuilder.PEmoduleImage.Read(dir).Write())
+            Assert.Equal(before, File.ReadAllBytes(Path.Combine(dir, "imageinfo.bin")))
+            Assert.Equal(&H200L, New FileInfo(Path.Combine(dir, "S000")).Length)
         End Sub
 
         <Fact>

@@ -30,7 +30,8 @@ Namespace OsBuilder.Tests
 
         <Fact>
         Public Sub ImportOfThreePackagesKeepsOverridesAndDeletions()
-            Dim rc = ImportThree(SampleKitchen.NewFolder())
+            Dim root As String = SampleKitchen.NewFolder()
+            Dim rc = ImportThree(root)
 
             Dim test = rc("HKEY_LOCAL_MACHINE\SOFTWARE\TEST")
             Assert.Equal("""Beta""", test.Parameter("""Name""").Value)
@@ -49,6 +50,25 @@ Namespace OsBuilder.Tests
             Assert.True(rc.KeyExists("HKEY_LOCAL_MACHINE\Software\OldStuff"))
             ' Предки добавлены пустыми ключами: HKCU, HKCU\ControlPanel, HKLM, Software, OldStuff, Test
             Assert.Equal(6, rc.KeysCount)
+            ' Ключ Old, удалённый пакетом C, добавлен снова и снова удалён
+            rc.Import(WriteRgu(root, "PkgD", "d.rgu", "[HKEY_LOCAL_MACHINE\Software\Old]", """Y""=dword:3", "[-HKEY_LOCAL_MACHINE\Software\Old]"))
+            Assert.False(rc.KeyExists("HKEY_LOCAL_MACHINE\Software\Old"))
+        End Sub
+
+        ' provxml пакета в просмотре реестра: параметр после вложенного ключа остаётся в своём ключе
+        <Fact>
+        Public Sub ProvxmlParmAfterChildKeyStaysInItsKey()
+            Dim root As String = SampleKitchen.NewFolder()
+            Dim xml As String = Path.Combine(root, "a.provxml")
+            File.WriteAllText(xml, "<wap-provisioningdoc><characteristic type=""Registry""><characteristic type=""HKLM\Software\Prov"">" &
+                "<characteristic type=""Child""><parm name=""Inner"" value=""1"" datatype=""integer""/></characteristic>" &
+                "<parm name=""Outer"" value=""x"" datatype=""string""/></characteristic></characteristic></wap-provisioningdoc>")
+            Dim rc As New Global.OsBuilder.RegComplex
+            Dim rgu As String = Path.Combine(root, "a.rgu")
+            rc.ConvertProvxml(xml, rgu)
+            rc.Import(rgu, xml)
+            Assert.Equal("""x""", rc("HKEY_LOCAL_MACHINE\SOFTWARE\PROV").Parameter("""Outer""").Value)
+            Assert.Equal(1, rc("HKEY_LOCAL_MACHINE\SOFTWARE\PROV\CHILD").ParametersCount)
         End Sub
 
         <Fact>

@@ -46,6 +46,22 @@ Namespace OsBuilder.Tests
                 End Sub)
         End Sub
 
+        ' Образ с повреждённым IMGFS не открывается: сообщение, и форма снова готова к работе
+        <Fact>
+        Public Sub ImageWithDamagedImgfsIsRefused()
+            Run(Sub(f, root)
+                    Dim tpl As String = Path.Combine(root, "ROM", "ROM.tpl")
+                    Dim bytes As Byte() = File.ReadAllBytes(tpl)
+                    Dim sign As Byte() = Global.OsBuilder.mdl_CommonFunctions.Sign_IMGFS
+                    ' размер блока в заголовке IMGFS (смещение 36) обнулён
+                    Array.Clear(bytes, Enumerable.Range(0, bytes.Length - 16).First(Function(i) bytes.Skip(i).Take(16).SequenceEqual(sign)) + 36, 4)
+                    File.WriteAllBytes(tpl, bytes)
+                    f.dlgFileOpen.FileName = tpl
+                    Assert.NotEmpty(KitchenTests.Answering(DialogResult.OK, Sub() f.mnu_FileOpenRom.PerformClick()))
+                    Assert.Equal(Cursors.Default, f.Cursor)
+                End Sub)
+        End Sub
+
         ' Выбранное сжатие IMGFS записывается в сохранённый шаблон
         <Fact>
         Public Sub ChosenImgfsCompressionIsSaved()
